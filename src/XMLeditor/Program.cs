@@ -1,0 +1,20 @@
+namespace XMLEditor
+{
+    using System;
+    using System.Windows.Forms;
+
+    static class Program
+    {
+        /// <summary>
+        /// The main entry point for the application.
+        /// </summary>
+        [STAThread]
+        static void Main()
+        {
+            Application.EnableVisualStyles();
+            // Must run before any window is created; false keeps GDI text rendering.
+            Application.SetCompatibleTextRenderingDefault(false);
+            Application.Run(new frmXmlEditor());
+        }
+    }
+}
