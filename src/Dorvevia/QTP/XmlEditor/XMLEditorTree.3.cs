@@ -488,8 +488,7 @@ namespace Dorvevia.QTP.XmlEditor
 			IQTParamCtl paramLauncher = null;
 			try
 			{
-				System.Type typ = System.Type.GetTypeFromProgID("Dorvevia.QTParamDlgLauncher");
-				paramLauncher = System.Activator.CreateInstance(typ) as IQTParamCtl;
+				paramLauncher = Microsoft.VisualBasic.Interaction.CreateObject("Dorvevia.QTParamDlgLauncher") as IQTParamCtl;
 			}
 			catch (Exception)
 			{

@@ -554,8 +554,7 @@ namespace Dorvevia.QTP.XmlEditor
                     {
                         // Creation errors are swallowed here. A null ctrl is then reported as a
                         // general error below.
-                        Type t = Type.GetTypeFromProgID("Dorvevia.QTParamDlgLauncher");
-                        ctrl = Activator.CreateInstance(t) as IQTParamCtl;
+                        ctrl = Microsoft.VisualBasic.Interaction.CreateObject("Dorvevia.QTParamDlgLauncher") as IQTParamCtl;
                     }
                     catch
                     {}
@@ -601,8 +600,7 @@ namespace Dorvevia.QTP.XmlEditor
                     IQTParamCtl ctrl = null;
                     try
                     {
-                        Type t = Type.GetTypeFromProgID("Dorvevia.QTParamDlgLauncher");
-                        ctrl = Activator.CreateInstance(t) as IQTParamCtl;
+                        ctrl = Microsoft.VisualBasic.Interaction.CreateObject("Dorvevia.QTParamDlgLauncher") as IQTParamCtl;
                     }
                     catch
                     {}

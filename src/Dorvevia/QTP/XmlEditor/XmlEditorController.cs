@@ -59,8 +59,7 @@ namespace Dorvevia.QTP.XmlEditor
 
             // The helper is created late-bound through its ProgID; a failed or mismatched
             // activation makes construction fail outright.
-            Type oType = Type.GetTypeFromProgID("Dorvevia.XmlDataHelper");
-            m_oTagHelper = Activator.CreateInstance(oType) as XMLExData.IXMLDataHelper;
+            m_oTagHelper = Microsoft.VisualBasic.Interaction.CreateObject("Dorvevia.XmlDataHelper") as XMLExData.IXMLDataHelper;
             if (m_oTagHelper == null)
             {
                 throw new System.Runtime.InteropServices.COMException();
@@ -130,8 +129,7 @@ namespace Dorvevia.QTP.XmlEditor
         {
             // Each text load creates a new document, so nothing from the previous document
             // survives.
-            Type oType = Type.GetTypeFromProgID("Dorvevia.XmlDataIfsImpl");
-            m_oXmlDoc = (MicXmlIfs.IXMLIfs3)Activator.CreateInstance(oType);
+            m_oXmlDoc = (MicXmlIfs.IXMLIfs3)Microsoft.VisualBasic.Interaction.CreateObject("Dorvevia.XmlDataIfsImpl");
             try
             {
                 // A null or empty string leaves the new document unloaded instead of calling Load
@@ -193,8 +191,7 @@ namespace Dorvevia.QTP.XmlEditor
         public void LoadXmlFile(string sFileName)
         {
             // As with text loading, a file load always starts from a new document.
-            Type oType = Type.GetTypeFromProgID("Dorvevia.XmlDataIfsImpl");
-            m_oXmlDoc = (MicXmlIfs.IXMLIfs3)Activator.CreateInstance(oType);
+            m_oXmlDoc = (MicXmlIfs.IXMLIfs3)Microsoft.VisualBasic.Interaction.CreateObject("Dorvevia.XmlDataIfsImpl");
 
             try
             {
