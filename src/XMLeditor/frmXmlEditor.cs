@@ -141,7 +141,7 @@ namespace XMLEditor
 			// Matches the text the loader gives the document node, the top of the tree.
 			if (nodeCurrent.Text != "#document")
 			{
-				nodeCurrent.Nodes.Remove(nodeCurrent);
+				nodeCurrent.Remove();
 			}
 			else
 			{
@@ -164,7 +164,7 @@ namespace XMLEditor
 			string newNode = txtNewNodeAdd.Text;
 			// Only the Element type gets angle brackets, added where missing, e.g. Name becomes
 			// <Name>; values are added as typed.
-			if (this.cmbType.SelectedText.ToLower() == "element")
+			if (this.cmbType.Text.ToLower() == "element")
 			{
 				if (newNode.Substring(0, 1) != "<")
 					newNode = "<" + newNode;
@@ -218,8 +218,8 @@ namespace XMLEditor
 		/// </summary>
 		private void pbLogo_Click(object sender, EventArgs e)
 		{
-            // A URL passed to Process.Start is opened by the shell in the default browser.
-            System.Diagnostics.Process.Start("http://www.xmltools.example");
+            // xdg-open hands the URL to the desktop's default browser (Mono cannot shell-execute a URL).
+            System.Diagnostics.Process.Start("xdg-open", "http://www.xmltools.example");
 		}
 
 		/// <summary>
