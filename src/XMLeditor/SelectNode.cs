@@ -57,11 +57,11 @@ namespace XMLEditor
             }
         }
         /// <summary>
-        /// With full-row selection and no multiselect, SelectedRows[0] is the clicked row.
+        /// The clicked row is taken from the event (Mono raises CellClick before it selects the row).
         /// </summary>
         private void dgvMatches_CellClick(object sender, DataGridViewCellEventArgs e) //Click event for node in datagridview
         {
-            string nodeseq = this.dgvMatches.SelectedRows[0].Cells["Nodesequenze"].Value.ToString();
+            string nodeseq = this.dgvMatches.Rows[e.RowIndex].Cells["Nodesequenze"].Value.ToString();
             GlobalDataContainer.Sequenze = nodeseq;
             //don't close this form! the Main Form checks if this form is still open and then closes it
         }

@@ -71,7 +71,7 @@ namespace XMLEditor
             this.dgvHistory.Name = "dgvHistory";
             this.dgvHistory.Size = new System.Drawing.Size(898, 117);
             this.dgvHistory.TabIndex = 4;
-            this.dgvHistory.CellContentDoubleClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.dgvHistory_CellContentDoubleClick);
+            this.dgvHistory.CellDoubleClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.dgvHistory_CellContentDoubleClick);
             // 
             // tbSearch
             // 
