@@ -76,12 +76,14 @@ Partial Public Class ExRichTextBox
     End Sub
 
     Public Function GetLineHeight(ByVal RichTextFont As System.Drawing.Font) As Int32
-        ' A throwaway box with two line breaks; index 1 is taken as the start of the second line.
+        ' A throwaway box with two one-character line breaks, its handle created so positions are
+        ' laid out; index 1 is taken as the start of the second line.
         ' For example, Y values of 1 and 13 give a height of 12.
         Dim LineBox As New RichTextBox
         Dim Pt, Pt1 As System.Drawing.Point
         LineBox.Font = RichTextFont
-        LineBox.Text = vbCrLf + vbCrLf
+        LineBox.Text = vbLf + vbLf
+        LineBox.CreateControl()
         Pt = LineBox.GetPositionFromCharIndex(0)
         Pt1 = LineBox.GetPositionFromCharIndex(1)
         GetLineHeight = Pt1.Y - Pt.Y

@@ -67,7 +67,7 @@ Public Class Form3
         FindStart = 0
         FindSelectionLength = 0
         FindStrings()
-        Dispose()
+        Close()
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
@@ -77,7 +77,7 @@ Public Class Form3
             Exit Sub
         End If
         FindStrings()
-        Dispose()
+        Close()
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
@@ -89,12 +89,12 @@ Public Class Form3
         FindStart = 0
         FindSelectionLength = 0
         FindStrings()
-        Dispose()
+        Close()
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         RepFlag = 3
-        Dispose()
+        Close()
     End Sub
 
     Public Sub FindStrings()
@@ -109,7 +109,7 @@ Public Class Form3
         End If
         ' Length of the search text, the span a match covers.
         BoxTextLength = TextBox1.TextLength
-        Dispose()
+        Close()
     End Sub
 
     Private Sub Form3_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing

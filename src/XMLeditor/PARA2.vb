@@ -4,7 +4,7 @@ Imports System.Drawing.Printing
 Imports System.Windows.Forms
 
 Namespace XMLeditor
-Class PARA2
+Public Class PARA2
     ''' <summary>
     ''' The structure is marshalled by reference, so the field order and sizes below must match the
     ''' Win32 PARAFORMAT2 layout exactly.
