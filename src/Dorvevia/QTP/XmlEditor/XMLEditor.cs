@@ -1,10 +1,6 @@
 using System;
 using System.Resources;
 
-using MicAssemblies;
-using Dorvevia_Legacy;
-using Dorvevia.QTP.ExtensionsCommon;
-using Dorvevia.QTP.ExtensionsCommon.Settings;
 
 using XMLDataIfsLib;
 
@@ -14,7 +10,6 @@ using System.Windows.Forms;
 using System.Collections;
 using Infragistics.Win.UltraWinTree;
 
-using Dorvevia.QTP.Utils.Localization;
 
 using QTParamCtlLib;
 using ExposeInterfacesLib;

@@ -196,7 +196,7 @@ namespace Dorvevia.QTP.XmlEditor
 
 		private void AttributesGrid_BeforeRowsDeleted(object sender, Infragistics.Win.UltraWinGrid.BeforeRowsDeletedEventArgs e)
 		{
-			if (i != null) 
+			if (i_DeleteAttribute != null) 
 			{
 				// Deletion is confirmed through the editor's own handling instead of the grid's
 				// built-in prompt.
@@ -232,7 +232,7 @@ namespace Dorvevia.QTP.XmlEditor
 					if (stAttribName != null && stAttribName.Length > 0) 
 					{
 						EditorAttributeEventArgs data = new EditorAttributeEventArgs(tagData, nIndex, stAttribName, stAttribValue, bChecked);
-						i.Invoke ( data );
+						i_DeleteAttribute.Invoke ( data );
 						// Cancel is overwritten for each row, so when several rows are deleted the
 						// last named row decides.
 						e.Cancel = data.Cancel;
@@ -308,7 +308,7 @@ namespace Dorvevia.QTP.XmlEditor
 				{
 					try
 					{
-						if (j != null) 
+						if (i_EditAttribute != null) 
 						{
 							EditorAttributeEventArgs data;
 							if (cell == null)
@@ -319,7 +319,7 @@ namespace Dorvevia.QTP.XmlEditor
 							{
 								data = new EditorAttributeEventArgs(tag, row.Index, cell.Row.Cells["Attribute"].Value.ToString(), cell.Row.Cells["Value"].Value.ToString(), (ShowCheckBoxes) ? (bool)cell.Row.Cells["Check"].Value : false);
 							}
-							j.Invoke ( data );
+							i_EditAttribute.Invoke ( data );
 							
 							if (!data.Cancel)
 							{
@@ -339,7 +339,7 @@ namespace Dorvevia.QTP.XmlEditor
 						EditorNodesEventArgs data = new EditorNodesEventArgs(tag);
 						// CellChange supplies the new text, while AfterCellUpdate passes null and
 						// the committed cell value is used instead.
-						q.Invoke(data, newValueOfNode ?? cell.Value.ToString());
+						i_EditValue.Invoke(data, newValueOfNode ?? cell.Value.ToString());
 						UpdateValueNodeName(XmlTreeView.SelectedNodes[0], tag);
 						SetDirty(true);
 					}
@@ -363,7 +363,7 @@ namespace Dorvevia.QTP.XmlEditor
 		{
 			try
 			{
-				if (e.Row.IsAddRow && h != null) 
+				if (e.Row.IsAddRow && i_AddAttribute != null) 
 				{
 					if (XmlTreeView.SelectedNodes.Count != 1) 
 					{
@@ -385,7 +385,7 @@ namespace Dorvevia.QTP.XmlEditor
 					string stAttribValue = e.Row.Cells["Value"].Value.ToString();
 
 					EditorAttributeEventArgs data = new EditorAttributeEventArgs(tagData, nIndex, stAttribName, stAttribValue, bChecked);
-					h( this , data );
+					i_AddAttribute( this , data );
 
 					if (!data.Cancel)
 					{
@@ -723,9 +723,9 @@ namespace Dorvevia.QTP.XmlEditor
 			}
 			finally
 			{
-				if (setRun != null)
+				if (setRun != null && Marshal.IsComObject(setRun))
 				{
-					// The COM reference is released in every path once it has been obtained.
+					// A COM reference is released in every path once it has been obtained.
 					Marshal.ReleaseComObject(setRun);
 				}
 			}
@@ -840,7 +840,7 @@ namespace Dorvevia.QTP.XmlEditor
                         throw new XmlEditorException(eEditorErrors.TooManyNodesSelected);
 
                     EditorNodesEventArgs data = new EditorNodesEventArgs();
-                    if (m != null) m.Invoke(data);
+                    if (i_AddNode != null) i_AddNode.Invoke(data);
                     SetDirty(true);
                     return;
                 }
@@ -854,7 +854,7 @@ namespace Dorvevia.QTP.XmlEditor
 				{
 					node.Expanded = true;
 				}
-				if (m != null) m.Invoke ( edata );
+				if (i_AddNode != null) i_AddNode.Invoke ( edata );
 				SetDirty(true);
 			}
 			catch (XmlEditorException ex)
@@ -883,7 +883,7 @@ namespace Dorvevia.QTP.XmlEditor
 					node.Expanded = true;
 				}
 				// The new sibling goes directly after the selected node.
-				if (o != null) o.Invoke ( e, node.Index+1 );
+				if (i_InsertSibling != null) i_InsertSibling.Invoke ( e, node.Index+1 );
 				SetDirty(true);
 			}
 			catch (XmlEditorException ex)
@@ -912,7 +912,7 @@ namespace Dorvevia.QTP.XmlEditor
                         throw new XmlEditorException(eEditorErrors.TooManyNodesSelected);
                     Cursor.Current = Cursors.WaitCursor;
                     EditorNodesEventArgs data = new EditorNodesEventArgs();
-                    if (k != null) k.Invoke(data, -1);
+                    if (i_ImportXML != null) i_ImportXML.Invoke(data, -1);
                     Cursor.Current = Cursors.Default;
                     SetDirty(true);
                     return;
@@ -923,7 +923,7 @@ namespace Dorvevia.QTP.XmlEditor
 				EditorNodesEventArgs e = new EditorNodesEventArgs(tagData);
 				Cursor.Current = Cursors.WaitCursor;
 				// The import is given the selected node's own index.
-				if (k != null) k.Invoke ( e, node.Index );
+				if (i_ImportXML != null) i_ImportXML.Invoke ( e, node.Index );
 				Cursor.Current = Cursors.Default;
 				SetDirty(true);
 			}
@@ -947,7 +947,7 @@ namespace Dorvevia.QTP.XmlEditor
 				UltraTreeNode node = XmlTreeView.SelectedNodes[0];
 				IXMLTagData tagData = node.Tag as IXMLTagData;
 				EditorNodesEventArgs e = new EditorNodesEventArgs(tagData);
-				if (p != null) p.Invoke ( e );
+				if (i_AddValue != null) i_AddValue.Invoke ( e );
 				SetDirty(true);
 			}
 			catch (XmlEditorException ex)
@@ -971,7 +971,7 @@ namespace Dorvevia.QTP.XmlEditor
 					dataArray.Add (tagData);
 				}
 				EditorNodesEventArgs e = new EditorNodesEventArgs(dataArray);
-				if (f != null) f.Invoke ( e );
+				if (i_DeleteNodes != null) i_DeleteNodes.Invoke ( e );
 				SetDirty(true);
 			}
 			catch (XmlEditorException ex)
@@ -987,7 +987,7 @@ namespace Dorvevia.QTP.XmlEditor
 		{
 			try 
 			{
-				if (l != null) l.Invoke();
+				if (i_ExportXML != null) i_ExportXML.Invoke();
 			}
 			catch (XmlEditorException ex)
 			{
@@ -1009,7 +1009,7 @@ namespace Dorvevia.QTP.XmlEditor
 				UltraTreeNode node = XmlTreeView.SelectedNodes[0];
 				IXMLTagData tagData = node.Tag as IXMLTagData;
 				EditorNodesEventArgs e = new EditorNodesEventArgs(tagData);
-				if (r != null) r.Invoke ( e );
+				if (i_EditXML != null) i_EditXML.Invoke ( e );
 				//SetDirty only if the user made some changes
 				if (!e.Cancel)
 				{

@@ -170,12 +170,12 @@ namespace Dorvevia.QTP.XmlEditor
 
         #region AfterSelect 
         /// <summary>
-        /// Without a listener on d the handler returns before the read-only menu reset below, so in
+        /// Without a listener on i_SelectedNodeChanged the handler returns before the read-only menu reset below, so in
         /// that case the menus are not restricted here.
         /// </summary>
         private void XmlTreeView_AfterSelect(object sender, SelectEventArgs e)
         {
-            if (this.d == null)
+            if (this.i_SelectedNodeChanged == null)
                 return;
 
             // Only nodes whose Tag is an IXMLTagData reach the listeners; other selected nodes are
@@ -191,7 +191,7 @@ namespace Dorvevia.QTP.XmlEditor
             }
 
             EditorNodesEventArgs args = new EditorNodesEventArgs(selectedNodes);
-            this.d(this, args);            
+            this.i_SelectedNodeChanged(this, args);            
 
             //In read-only mode only the export command stays enabled.
             if( ReadOnly && XmlTreeView.Nodes.Count > 0 )
@@ -205,18 +205,18 @@ namespace Dorvevia.QTP.XmlEditor
 
         /// <summary>
         /// The control's own confirmation prompt is always suppressed; the decision to delete comes
-        /// from the listener on f through args.Cancel. Without a listener the delete goes ahead and
+        /// from the listener on i_DeleteNodes through args.Cancel. Without a listener the delete goes ahead and
         /// the dirty flag is not set.
         /// </summary>
         private void XmlTreeView_BeforeDelete(object sender,BeforeNodesDeletedEventArgs e)
         {
             e.DisplayPromptMsg = false;
 
-            if(f != null)
+            if(i_DeleteNodes != null)
             {
                 ArrayList alSelectedNodes = GetDataFromTreeNode( e.Nodes );
                 EditorNodesEventArgs args = new EditorNodesEventArgs( alSelectedNodes);
-                this.f(args);
+                this.i_DeleteNodes(args);
                 e.Cancel = args.Cancel;
                 if(!e.Cancel)
                     SetDirty(true);
@@ -265,10 +265,10 @@ namespace Dorvevia.QTP.XmlEditor
 
             // The node is marked dirty only when a listener exists and did not cancel; nodes
             // without IXMLTagData tags raise no event and never mark the node dirty.
-            if (this.g != null && checkArgs != null )
+            if (this.i_BeforeCheckNode != null && checkArgs != null )
             {
                 //Throw custom event.
-                this.g(checkArgs);
+                this.i_BeforeCheckNode(checkArgs);
                 e.Cancel = checkArgs.Cancel;
                 if (!e.Cancel)
                     SetDirty(true);

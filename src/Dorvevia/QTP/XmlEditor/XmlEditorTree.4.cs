@@ -4,12 +4,8 @@ using Dorvevia.QTP.NetUtils;
 using ExposeInterfacesLib;
 using Infragistics.Win;
 using Infragistics.Win.UltraWinTree;
-using QTUtil2;
 using IXVEVO.QTP.XmlCheckpoint;
 using XMLEditorIfsLib;
-using XMLParamCtlLib;
-using ParamCtlLib;
-using ParamCtlLib.VSExtenders;
 
 
 namespace Dorvevia.QTP.XmlEditor
@@ -344,7 +340,9 @@ namespace Dorvevia.QTP.XmlEditor
 				return;
 
 			// The copy goes under the first selected node. m_bCut is still set at this point, so
-			// PasteNodeRecursive passes the cut state in the event data.
+			// PasteNodeRecursive passes the cut state in the event data. The target's own children
+			// are built first, since the paste marks it as expanded.
+			node.Expanded = true;
 			UltraTreeNode newNode = PasteNodeRecursive(node, m_NodesToCopy[0]);
 
 			// cut requires removing the original node:
@@ -393,7 +391,7 @@ namespace Dorvevia.QTP.XmlEditor
 			}
 
 			SetDirty(true);
-			if (s != null)
+			if (i_UpdateMenus != null)
 			{
 				EditorNodesEventArgs EventData = null;
 				if (XmlTreeView.Nodes.Count > 0)
@@ -404,7 +402,7 @@ namespace Dorvevia.QTP.XmlEditor
 						EventData = new EditorNodesEventArgs((XMLExtendedDataIfsLib.IXMLTagData)selectedNode.Tag);
 					}
 				}
-				s(EventData);
+				i_UpdateMenus(EventData);
 			}
 		}
 
@@ -769,9 +767,9 @@ namespace Dorvevia.QTP.XmlEditor
 			EventData.AllItems.Insert(3, m_bCut);						
 
 			// call 'after paste' function that does all the handling:
-			if (n != null)
+			if (i_PasteNode != null)
 			{
-				n(EventData);
+				i_PasteNode(EventData);
 			}
 			else
 			{

@@ -1,7 +1,5 @@
 using System;
 using ExposeInterfacesLib;
-using Dorvevia.QTP.XMLEditorTreeParams;
-using Dorvevia.QTP.XmlEditor.Structures;
 using Dorvevia.QTP.XmlEditor;
 
 namespace Dorvevia.QTP.XmlEditor
@@ -10,7 +8,6 @@ namespace Dorvevia.QTP.XmlEditor
 	using System.Windows.Forms;
 	using System.Data;
 	using System.Drawing;
-	using Dorvevia.QTP.LogManager;	
 	using IXVEVO.QTP.XmlCheckpoint;
 
 	/// <summary>

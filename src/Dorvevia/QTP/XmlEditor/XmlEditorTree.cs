@@ -18,6 +18,9 @@ namespace Dorvevia.QTP.XmlEditor
     public delegate void DeleteNodesHandler(EditorNodesEventArgs oData);
     
     // BeforeUpdateAttributes
+    /// <summary>
+    /// Receives the attribute list before attributes are updated; the element type is left untyped.
+    /// </summary>
     public delegate void BeforeUpdateAttributesHanlder(ArrayList oAttributesArr); 
     
     #endregion Control Steuerung Argument Daten

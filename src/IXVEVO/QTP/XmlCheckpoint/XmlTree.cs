@@ -47,6 +47,33 @@ namespace IXVEVO.QTP.XmlCheckpoint
             set { m_number_of_nodes = value; }
         }
 
+        /// <summary>
+        /// Copy, cut and paste for the editor's buttons and menu items, as the keys do them: copy
+        /// and cut raise BeforeCopy / BeforeCut with the selected nodes; paste raises BeforePaste
+        /// into the first selected node and, when no handler cancelled it, AfterPaste.
+        /// </summary>
+        public void CopySelectedNodes()
+        {
+            if (SelectedNodes.Count > 0)
+                OnBeforeCopy(new BeforeCopyEventArgs(SelectedNodes));
+        }
+
+        public void CutSelectedNodes()
+        {
+            if (SelectedNodes.Count > 0)
+                OnBeforeCut(new BeforeCutEventArgs(SelectedNodes));
+        }
+
+        public void PasteNodes()
+        {
+            if (SelectedNodes.Count == 0)
+                return;
+            BeforePasteEventArgs e = new BeforePasteEventArgs(SelectedNodes[0]);
+            OnBeforePaste(e);
+            if (!e.Cancel)
+                OnAfterPaste(new AfterPasteEventArgs(SelectedNodes[0]));
+        }
+
         protected override void OnKeyDown(KeyEventArgs e)
         {
             if (e.KeyCode == Keys.Multiply)
