@@ -1,6 +1,10 @@
 using System;
+using System.Drawing;
 using System.IO;
+using System.Windows.Forms;
 using Dorvevia.QTP.XmlEditor;
+using ExposeInterfacesLib;
+using MicSetObjLib;
 
 // The host's part: it makes the editor dialog, hands it the XML of the file named on the command
 // line, shows it and reads the results back through XmlEditorFormIfs.
@@ -11,8 +15,12 @@ static class Program
     {
         if (args.Length < 1)
         {
-            Console.WriteLine("usage: PluginHost <file.xml>");
+            Console.WriteLine("usage: PluginHost <file.xml> [checkpoint|output]");
             return 1;
+        }
+        if (args.Length > 1)
+        {
+            return ShowCheckpoint(args[0], args[1] == "output");
         }
         XmlEditorFormIfs editor = new XmlEditorForm();
         editor.SetProperties("XML Editor", Path.GetFileNameWithoutExtension(args[0]), "", true, true);
@@ -32,6 +40,35 @@ static class Program
         XMLDataIfsLib.IXMLElemIfs2 root = ((XMLExtendedDataIfsLib.IXMLTagData)oXmlTag).XMLElemIfs as XMLDataIfsLib.IXMLElemIfs2;
         Console.WriteLine(((XMLDataIfsLib.IXMLIfs3)root.Document).ToString());
         editor.Dispose2();
+        return 0;
+    }
+
+    // The host's checkpoint dialog: two checkpoint editors on the same document, their selections
+    // kept in step, over the stand-in rack with its test options setting; applied on OK.
+    static int ShowCheckpoint(string sFile, bool bOutput)
+    {
+        ObjectRack rack = new ObjectRack();
+        ScriptSetting setting = new ScriptSetting();
+        rack.AddObject(XmlEditorTree.RACK_NAME_TEST_OPTIONS, setting);
+        Form host = new Form { Text = "Checkpoint", ClientSize = new Size(640, 830) };
+        XmlAdvancedEditor editor = new XmlAdvancedEditor { Dock = DockStyle.Fill, ShowCheckBoxes = true, IsOutput = bOutput };
+        XmlAdvancedEditor other = new XmlAdvancedEditor { Dock = DockStyle.Bottom, Height = 400, ShowCheckBoxes = true, IsOutput = bOutput };
+        Button ok = new Button { Text = "OK", Dock = DockStyle.Bottom, DialogResult = DialogResult.OK };
+        host.Controls.AddRange(new Control[] { editor, other, ok });
+        editor.SetRack(rack);
+        editor.LoadXml(File.ReadAllText(sFile));
+        other.LoadXml(editor.GetTagData());
+        editor.Sync(other);
+        other.Sync(editor);
+        if (host.ShowDialog() == DialogResult.OK)
+        {
+            editor.FinalApply();
+        }
+        string sXml;
+        editor.GetXmlData(out sXml);
+        Console.WriteLine("EnvVarsDirty: " + setting["EnvVarsDirty"]);
+        Console.WriteLine(sXml);
+        host.Dispose();
         return 0;
     }
 }

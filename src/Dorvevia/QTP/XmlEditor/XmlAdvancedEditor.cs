@@ -125,7 +125,8 @@ namespace Dorvevia.QTP.XmlEditor
             // Upper limit for the child count. It grows when a loaded count does not fit.
             this.numChildNum.Maximum = 100000;
             this.numChildNum.Name = "numChildNum";
-            this.numChildNum.TextAlign = HorizontalAlignment.Right;
+            // Left: Mono draws right-aligned text under the spin buttons, where it cannot be seen.
+            this.numChildNum.TextAlign = HorizontalAlignment.Left;
             this.numChildNum.Height = 17;
             this.numChildNum.Width = 60;
             // Indented 20 pixels under the child check box. 33 + 34 + 8 gives Y = 75, X = 28.
