@@ -1,8 +1,8 @@
 // Stand-in for the commercial UI component library's tree (namespace Infragistics.Win.UltraWinTree),
 // built on the WinForms TreeView. Only the members the plug-in calls. Node data, check boxes,
-// multi-selection, the active node and the tree events work for real; Sort and the Allow* flags of
-// Override are stored (Allow* gate the Delete / Ctrl+C / Ctrl+X / Ctrl+V keys), looks are applied
-// where the TreeView can show them.
+// multi-selection, the active node and the tree events work for real; Sort, SelectionType and the
+// Allow* flags of Override are stored (Allow* gate the Delete / Ctrl+C / Ctrl+X / Ctrl+V keys), looks
+// are applied where the TreeView can show them.
 using System;
 using System.Collections;
 using System.ComponentModel;
@@ -12,10 +12,10 @@ using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinTree
 {
-    public enum ShowExpansionIndicator { Default, Always, Never, CheckOnExpand, CheckOnDisplay }
-    public enum NodeStyle { Default, Standard, CheckBox, CheckBoxTriState, OptionButton, Synchronized }
-    public enum SelectType { Default, None, Single, Extended, ExtendedAutoDrag, SingleAutoDrag }
-    public enum SortType { Default, None, Ascending, Descending }
+    public enum ShowExpansionIndicator { Default, Never, CheckOnExpand }
+    public enum NodeStyle { Default, CheckBox }
+    public enum SelectType { None }
+    public enum SortType { Descending }
 
     public delegate void BeforeCheckEventHandler(object sender, BeforeCheckEventArgs e);
     public delegate void AfterNodeChangedEventHandler(object sender, NodeEventArgs e);
@@ -73,23 +73,21 @@ namespace Infragistics.Win.UltraWinTree
 
     public class AfterCutEventArgs : EventArgs
     {
-        public AfterCutEventArgs(SelectedNodesCollection nodes) { Nodes = new SelectedNodesCollection(nodes.Cast<UltraTreeNode>()); }
         public SelectedNodesCollection Nodes { get; private set; }
     }
 
-    /// <summary>ParentNode receives the paste; Nodes are the nodes being pasted (may be empty).</summary>
+    /// <summary>ParentNode receives the paste; Nodes, the nodes the paste has put in, stay empty:
+    /// nothing is pasted but by the handlers.</summary>
     public class BeforePasteEventArgs : CancelEventArgs
     {
-        public BeforePasteEventArgs(UltraTreeNode parentNode, params UltraTreeNode[] nodes) { ParentNode = parentNode; Nodes = nodes ?? new UltraTreeNode[0]; }
+        public BeforePasteEventArgs(UltraTreeNode parentNode) { ParentNode = parentNode; Nodes = new UltraTreeNode[0]; }
         public UltraTreeNode ParentNode { get; private set; }
         public UltraTreeNode[] Nodes { get; private set; }
     }
 
     public class AfterPasteEventArgs : EventArgs
     {
-        public AfterPasteEventArgs(UltraTreeNode parentNode, params UltraTreeNode[] nodes) { ParentNode = parentNode; Nodes = nodes ?? new UltraTreeNode[0]; }
-        public UltraTreeNode ParentNode { get; private set; }
-        public UltraTreeNode[] Nodes { get; private set; }
+        public AfterPasteEventArgs(UltraTreeNode parentNode) { }
     }
 
     /// <summary>Settings of a tree, a node or a node collection; Changed tells the owner to redraw.</summary>
@@ -135,10 +133,9 @@ namespace Infragistics.Win.UltraWinTree
         internal CheckState m_check;
         internal bool m_selected, m_expandChecked;
 
-        internal UltraTreeNode(string key, string text) : base(text) { Name = key ?? ""; }
+        internal UltraTreeNode(string text) : base(text) { }
 
         internal UltraTree Tree { get { return TreeView as UltraTree; } }
-        public string Key { get { return Name; } }
         public object DataKey { get; set; }
         public new UltraTreeNode Parent { get { return base.Parent as UltraTreeNode; } }
         public new TreeNodesCollection Nodes { get { return m_nodes ?? (m_nodes = new TreeNodesCollection(base.Nodes)); } }
@@ -229,9 +226,8 @@ namespace Infragistics.Win.UltraWinTree
             BackColor = m_selected ? SystemColors.Highlight : (a != null ? a.BackColor : Color.Empty);
             ForeColor = m_selected ? SystemColors.HighlightText : (a != null ? a.ForeColor : Color.Empty);
             // A node that may have children shows the indicator through a placeholder child until
-            // its first expansion looks for them (ShowExpansionIndicator.CheckOnExpand / Always).
-            ShowExpansionIndicator ind = m_override != null ? m_override.ShowExpansionIndicator : ShowExpansionIndicator.Default;
-            if ((ind == ShowExpansionIndicator.CheckOnExpand || ind == ShowExpansionIndicator.Always)
+            // its first expansion looks for them (ShowExpansionIndicator.CheckOnExpand).
+            if (m_override != null && m_override.ShowExpansionIndicator == ShowExpansionIndicator.CheckOnExpand
                 && !m_expandChecked && base.Nodes.Count == 0)
                 base.Nodes.Add(new TreeNode());
         }
@@ -269,7 +265,7 @@ namespace Infragistics.Win.UltraWinTree
         public UltraTreeNode Insert(int index, string key, string text)
         {
             DropPlaceholder();
-            UltraTreeNode node = new UltraTreeNode(key, text);
+            UltraTreeNode node = new UltraTreeNode(text);
             m_inner.Insert(Math.Max(0, Math.Min(index, m_inner.Count)), node);
             node.ApplyLook();
             return node;
@@ -312,7 +308,7 @@ namespace Infragistics.Win.UltraWinTree
 
     /// <summary>
     /// The tree. A click or arrow key activates and selects a node (Ctrl+click adds a sibling to
-    /// the selection unless Override.SelectionType is Single); code does the same through ActiveNode
+    /// the selection); code does the same through ActiveNode
     /// and node.Selected (which replaces the selection). Numpad * expands the active node's whole
     /// subtree, Delete deletes the selected nodes (BeforeDelete first), Ctrl+C / Ctrl+X / Ctrl+V raise
     /// BeforeCopy / BeforeCut / BeforePaste (+ AfterPaste), each when Override allows it.
@@ -324,7 +320,6 @@ namespace Infragistics.Win.UltraWinTree
         readonly AppearancesCollection m_appearances = new AppearancesCollection();
         Override m_override;
         UltraTreeNode m_active;
-        UIElementBorderStyle m_border;
         internal int m_quietSelect, m_quietCheck, m_quietExpand;
 
         public UltraTree()
@@ -345,13 +340,6 @@ namespace Infragistics.Win.UltraWinTree
         public event BeforePasteEventHandler BeforePaste;
         public event AfterPasteEventHandler AfterPaste;
 
-        protected virtual void OnBeforeCheck(BeforeCheckEventArgs e) { if (BeforeCheck != null) BeforeCheck(this, e); }
-        protected virtual void OnAfterCheck(NodeEventArgs e) { if (AfterCheck != null) AfterCheck(this, e); }
-        protected virtual void OnAfterSelect(SelectEventArgs e) { if (AfterSelect != null) AfterSelect(this, e); }
-        protected virtual void OnBeforeExpand(CancelableNodeEventArgs e) { if (BeforeExpand != null) BeforeExpand(this, e); }
-        protected virtual void OnAfterExpand(NodeEventArgs e) { if (AfterExpand != null) AfterExpand(this, e); }
-        protected virtual void OnBeforeActivate(CancelableNodeEventArgs e) { if (BeforeActivate != null) BeforeActivate(this, e); }
-        protected virtual void OnBeforeDelete(BeforeNodesDeletedEventArgs e) { if (BeforeDelete != null) BeforeDelete(this, e); }
         protected virtual void OnBeforeCopy(BeforeCopyEventArgs e) { if (BeforeCopy != null) BeforeCopy(this, e); }
         protected virtual void OnBeforeCut(BeforeCutEventArgs e) { if (BeforeCut != null) BeforeCut(this, e); }
         protected virtual void OnBeforePaste(BeforePasteEventArgs e) { if (BeforePaste != null) BeforePaste(this, e); }
@@ -361,16 +349,7 @@ namespace Infragistics.Win.UltraWinTree
         public SelectedNodesCollection SelectedNodes { get { return m_selected; } }
         public AppearancesCollection Appearances { get { return m_appearances; } }
 
-        public new UIElementBorderStyle BorderStyle
-        {
-            get { return m_border; }
-            set
-            {
-                m_border = value;
-                base.BorderStyle = value == UIElementBorderStyle.None ? System.Windows.Forms.BorderStyle.None
-                    : value == UIElementBorderStyle.Solid ? System.Windows.Forms.BorderStyle.FixedSingle : System.Windows.Forms.BorderStyle.Fixed3D;
-            }
-        }
+        public new UIElementBorderStyle BorderStyle { get; set; }
 
         public Override Override
         {
@@ -387,7 +366,7 @@ namespace Infragistics.Win.UltraWinTree
         void ApplyOverride(object sender, EventArgs e)
         {
             LabelEdit = m_override.LabelEdit == DefaultableBoolean.True;
-            CheckBoxes = m_override.NodeStyle == NodeStyle.CheckBox || m_override.NodeStyle == NodeStyle.CheckBoxTriState;
+            CheckBoxes = m_override.NodeStyle == NodeStyle.CheckBox;
             short alpha = m_override.HasNodeAppearance ? m_override.NodeAppearance.AlphaLevel : (short)0;
             base.ForeColor = alpha > 0 && alpha < 255 ? SystemColors.GrayText : SystemColors.WindowText;
         }
@@ -402,7 +381,7 @@ namespace Infragistics.Win.UltraWinTree
                 if (value != null)
                 {
                     CancelableNodeEventArgs e = new CancelableNodeEventArgs(value);
-                    OnBeforeActivate(e);
+                    BeforeActivate?.Invoke(this, e);
                     if (e.Cancel) return;
                 }
                 m_active = value;
@@ -417,7 +396,7 @@ namespace Infragistics.Win.UltraWinTree
         public void BeginInit() { }
         public void EndInit() { }
 
-        internal void RaiseAfterSelect() { OnAfterSelect(new SelectEventArgs(new SelectedNodesCollection(m_selected.Cast<UltraTreeNode>()))); }
+        internal void RaiseAfterSelect() { AfterSelect?.Invoke(this, new SelectEventArgs(new SelectedNodesCollection(m_selected.Cast<UltraTreeNode>()))); }
 
         /// <summary>Selects or deselects a node and raises AfterSelect when the selection changed.
         /// Without extend the node replaces the selection; with it the node joins the selection when
@@ -444,10 +423,10 @@ namespace Infragistics.Win.UltraWinTree
         internal void ChangeCheck(UltraTreeNode node, CheckState value)
         {
             BeforeCheckEventArgs e = new BeforeCheckEventArgs(node, value);
-            OnBeforeCheck(e);
+            BeforeCheck?.Invoke(this, e);
             if (e.Cancel) return;
             node.SetCheck(value);
-            OnAfterCheck(new NodeEventArgs(node));
+            AfterCheck?.Invoke(this, new NodeEventArgs(node));
         }
 
         internal void SetExpanded(UltraTreeNode node, bool value)
@@ -456,13 +435,13 @@ namespace Infragistics.Win.UltraWinTree
             {
                 node.CheckOnExpand();
                 CancelableNodeEventArgs e = new CancelableNodeEventArgs(node);
-                OnBeforeExpand(e);
+                BeforeExpand?.Invoke(this, e);
                 if (e.Cancel) return;
             }
             m_quietExpand++;
             try { if (value) node.Expand(); else node.Collapse(); }
             finally { m_quietExpand--; }
-            if (value) OnAfterExpand(new NodeEventArgs(node));
+            if (value) AfterExpand?.Invoke(this, new NodeEventArgs(node));
         }
 
         /// <summary>Drops a node that is being removed (and its subtree) from the selection and the focus.</summary>
@@ -489,7 +468,7 @@ namespace Infragistics.Win.UltraWinTree
             else if (e.KeyCode == Keys.Delete && first != null && Allows(m_override.AllowDelete))
             {
                 BeforeNodesDeletedEventArgs d = new BeforeNodesDeletedEventArgs(m_selected.Cast<UltraTreeNode>().ToArray());
-                OnBeforeDelete(d);
+                BeforeDelete?.Invoke(this, d);
                 if (!d.Cancel && (!d.DisplayPromptMsg || MessageBox.Show(this, "Delete the selected nodes?", Text,
                     MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes))
                     foreach (UltraTreeNode n in d.Nodes) if (n.TreeView == this) n.Remove();
@@ -521,7 +500,7 @@ namespace Infragistics.Win.UltraWinTree
             if (m_quietSelect > 0 || e.Cancel) return;
             if (node == null) { e.Cancel = true; return; }
             CancelableNodeEventArgs a = new CancelableNodeEventArgs(node);
-            OnBeforeActivate(a);
+            BeforeActivate?.Invoke(this, a);
             e.Cancel = a.Cancel;
         }
 
@@ -531,7 +510,7 @@ namespace Infragistics.Win.UltraWinTree
             UltraTreeNode node = e.Node as UltraTreeNode;
             if (m_quietSelect > 0 || node == null) return;
             m_active = node;
-            bool extend = (ModifierKeys & Keys.Control) != 0 && m_override.SelectionType != SelectType.Single;
+            bool extend = (ModifierKeys & Keys.Control) != 0;
             SetSelected(node, !(extend && node.m_selected), extend);
         }
 
@@ -542,14 +521,14 @@ namespace Infragistics.Win.UltraWinTree
             if (m_quietExpand > 0 || e.Cancel || node == null) return;
             node.CheckOnExpand();
             CancelableNodeEventArgs a = new CancelableNodeEventArgs(node);
-            OnBeforeExpand(a);
+            BeforeExpand?.Invoke(this, a);
             e.Cancel = a.Cancel;
         }
 
         protected override void OnAfterExpand(TreeViewEventArgs e)
         {
             base.OnAfterExpand(e);
-            if (m_quietExpand == 0 && e.Node is UltraTreeNode) OnAfterExpand(new NodeEventArgs((UltraTreeNode)e.Node));
+            if (m_quietExpand == 0 && e.Node is UltraTreeNode) AfterExpand?.Invoke(this, new NodeEventArgs((UltraTreeNode)e.Node));
         }
 
         protected override void OnBeforeCheck(TreeViewCancelEventArgs e)
@@ -558,7 +537,7 @@ namespace Infragistics.Win.UltraWinTree
             UltraTreeNode node = e.Node as UltraTreeNode;
             if (m_quietCheck > 0 || e.Cancel || node == null) return;
             BeforeCheckEventArgs a = new BeforeCheckEventArgs(node, node.CheckedState == CheckState.Checked ? CheckState.Unchecked : CheckState.Checked);
-            OnBeforeCheck(a);
+            BeforeCheck?.Invoke(this, a);
             e.Cancel = a.Cancel;
             if (!a.Cancel) node.m_check = a.NewValue;
         }
@@ -566,7 +545,7 @@ namespace Infragistics.Win.UltraWinTree
         protected override void OnAfterCheck(TreeViewEventArgs e)
         {
             base.OnAfterCheck(e);
-            if (m_quietCheck == 0 && e.Node is UltraTreeNode) OnAfterCheck(new NodeEventArgs((UltraTreeNode)e.Node));
+            if (m_quietCheck == 0 && e.Node is UltraTreeNode) AfterCheck?.Invoke(this, new NodeEventArgs((UltraTreeNode)e.Node));
         }
     }
 }

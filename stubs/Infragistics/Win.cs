@@ -8,14 +8,14 @@ using System.Drawing;
 namespace Infragistics.Win
 {
     public enum DefaultableBoolean { Default, True, False }
-    public enum TextTrimming { Default, None, Character, Word, EllipsisCharacter, EllipsisWord, EllipsisPath }
-    public enum UIElementBorderStyle { Default, None, Solid, Inset, Raised, InsetSoft, RaisedSoft, Dashed, Dotted, Rounded1 }
-    public enum HAlign { Default, Left, Center, Right }
-    public enum VAlign { Default, Top, Middle, Bottom }
-    public enum ImageBackgroundStyle { Default, Centered, Stretched, Tiled }
-    public enum GradientStyle { Default, None, Vertical, Horizontal, BackwardDiagonal, ForwardDiagonal, Elliptical, Rectangular, Circular }
-    public enum Alpha { Default, Opaque, Transparent, UseAlphaLevel }
-    [Flags] public enum SpecialKeys { Alt = 1, Ctrl = 2, AltCtrl = 3, Shift = 4, AltShift = 5, CtrlShift = 6, All = 7 }
+    public enum TextTrimming { EllipsisWord }
+    public enum UIElementBorderStyle { RaisedSoft }
+    public enum HAlign { Left, Center }
+    public enum VAlign { Middle }
+    public enum ImageBackgroundStyle { Centered }
+    public enum GradientStyle { Vertical }
+    public enum Alpha { Transparent }
+    [Flags] public enum SpecialKeys { Alt = 1, Ctrl = 2, AltCtrl = 3 }
 
     /// <summary>Font settings as the designer writes them ("True"/"False"/"Default" strings).</summary>
     public class FontData
@@ -88,12 +88,10 @@ namespace Infragistics.Win
     }
 
     /// <summary>The control's named appearances, looked up by key.</summary>
-    public class AppearancesCollection : IEnumerable
+    public class AppearancesCollection
     {
         readonly ArrayList m_list = new ArrayList();
-        public int Add(Appearance appearance) { return m_list.Add(appearance); }
-        public int Count { get { return m_list.Count; } }
-        public Appearance this[int index] { get { return (Appearance)m_list[index]; } }
+        public void Add(Appearance appearance) { m_list.Add(appearance); }
         public Appearance this[string key]
         {
             get
@@ -103,7 +101,6 @@ namespace Infragistics.Win
                 throw new ArgumentException("No appearance with key " + key);
             }
         }
-        public IEnumerator GetEnumerator() { return m_list.GetEnumerator(); }
     }
 
     /// <summary>The editor of a cell: Value is what the user has typed so far.</summary>
