@@ -48,6 +48,10 @@ namespace XMLEditor
             this.cmbReview.Items.AddRange(_settings.GetLastFiles().ToArray());
             if (System.IO.File.Exists(_settings.LastFile))
             {
+                // The box names the reopened file (the .xml name for a .gz), as saving reads it there.
+                _isFillPathAutoModeOn = true;
+                this.tbCurrentFile.Text = _settings.LastFile.Replace(".gz", "").Replace(".GZ", "");
+                _isFillPathAutoModeOn = false;
                 LoadFile(_settings.LastFile);
                 bool success = LoadXMLFile();
                 if (!success)

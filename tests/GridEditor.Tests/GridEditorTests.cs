@@ -276,6 +276,12 @@ namespace XMLEditor.Tests
             Assert.Equal(new[] { "Save", "Player", "Enemy" }, Column(next, "dgvNodes", "Nodename"));
             Assert.Equal(new[] { xml }, Get<ComboBox>(next, "cmbReview").Items.Cast<string>());
             Assert.Equal(new[] { "Save/Player/Gold" }, Column(next, "dgvHistory", "xPath"));
+
+            Raise(Get<DataGridView>(next, "dgvNodes"), "OnCellClick", 2, 1);
+            Get<DataGridView>(next, "dgvNodeValues").Rows[1].Cells["Content"].Value = "777";
+            Answer("No");
+            Click(next, "btnSave");
+            Assert.Contains("<Gold>777</Gold>", File.ReadAllText(xml));
         }
 
         [Fact]
