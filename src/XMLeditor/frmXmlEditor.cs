@@ -5,6 +5,7 @@ namespace XMLEditor
     using System.Xml;
     using System.Diagnostics;
     using System.IO;
+    using System.Security;
     using System.Text;
 
     public partial class frmXmlEditor : Form
@@ -330,7 +331,7 @@ namespace XMLEditor
                 
                 // Strip brackets, e.g. <DBConfig> gives DBConfig; the #document top node starts
                 // with neither, so only its children are written.
-                if (tNode.Text.Substring(0, 1) == "<" || tNode.Text.Substring(0, 1) == "?")
+                if (tNode.Text.StartsWith("<") || tNode.Text.StartsWith("?"))
                 {
                     nodeText = tNode.Text.Replace("<", "");
                     nodeText = nodeText.Replace(">", "");
@@ -363,7 +364,7 @@ namespace XMLEditor
 
 			// Bracket-free name for the closing tag, e.g. <Parameters> closes as </Parameters>;
 			// text not starting with < or ? gets none.
-			if (node.Text.Substring(0, 1) == "<" || node.Text.Substring(0, 1) == "?")
+			if (node.Text.StartsWith("<") || node.Text.StartsWith("?"))
 			{
 				nodeTextCloser = node.Text.Replace("<", "");
 				nodeTextCloser = nodeTextCloser.Replace(">", "");
@@ -372,23 +373,35 @@ namespace XMLEditor
 			{
 
 				TreeNode tNode = (TreeNode)ie.Current;
-				if (tNode.Text.Substring(0, 1) == "<" || tNode.Text.Substring(0, 1) == "?")
+				// Attributes go into their element's opening tag, below, not into its content.
+				if (tNode.Text.StartsWith("ATTRIBUTE: "))
+					continue;
+				if (tNode.Text.StartsWith("<") || tNode.Text.StartsWith("?"))
 				{
 					nodeText = tNode.Text.Replace("<", "");
 					nodeText = nodeText.Replace(">", "");
 				}
-				// Leaves go out exactly as the tree shows them, so values, comments and
-				// declarations are written verbatim.
+				// A childless element is written closed, comments and declarations verbatim,
+				// values escaped.
 				if (tNode.GetNodeCount(true) == 0)
 				{
-					sw.WriteLine(tNode.Text);
+					if (tNode.Text.StartsWith("<?") || tNode.Text.StartsWith("<!"))
+						sw.WriteLine(tNode.Text);
+					else if (tNode.Text.StartsWith("<"))
+						sw.WriteLine("<" + nodeText + "/>");
+					else
+						sw.WriteLine(SecurityElement.Escape(tNode.Text));
 				}
 				else
 				{
-					// A node with children gets its opening tag here; the nested call writes its
-					// closing tag from nodeTextCloser.
+					// A node with children gets its opening tag here, with its ATTRIBUTE children as
+					// name="value"; the nested call writes its closing tag from nodeTextCloser.
+					string attributes = "";
+					foreach (TreeNode attribute in tNode.Nodes)
+						if (attribute.Text.StartsWith("ATTRIBUTE: "))
+							attributes += " " + attribute.Text.Substring(11) + "=\"" + SecurityElement.Escape(attribute.Nodes[0].Text) + "\"";
 					if (nodeText != "")
-						sw.WriteLine("<" + nodeText + ">");
+						sw.WriteLine("<" + nodeText + attributes + ">");
 				}
 				
 				if (tNode.GetNodeCount(true) > 0)

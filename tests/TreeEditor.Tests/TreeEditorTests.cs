@@ -176,30 +176,35 @@ namespace XMLEditor.Tests
         [Fact]
         public void SaveWritesTheTreeReloadsItAndConfirms()
         {
-            Open("<?xml version=\"1.0\"?><config><proc>sp_get</proc><params><param>x</param></params></config>");
+            Open("<?xml version=\"1.0\"?><config kind=\"sp\"><proc id=\"1\" note=\"a &amp; b\">sp_get</proc><params><param>x</param></params></config>");
             AddNode(Find("<params>"), "param", "Element");
-            AddNode(Tree.Nodes[0].Nodes[1].Nodes[1].Nodes[1], "y", "Value");
+            AddNode(Tree.Nodes[0].Nodes[1].Nodes[2].Nodes[1], "y", "Value");
+            Click(Find("sp_get"), MouseButtons.Left);
+            Field<TextBox>("txtSelectedNode").Text = "";
+            Field<Button>("btnCommitChanges").PerformClick();
             string output = Path.Combine(dir, "out.xml");
             Save(output);
 
             var saved = new System.Xml.XmlDocument();
             saved.Load(output);
-            Assert.Equal("sp_get", saved.SelectSingleNode("/config/proc").InnerText.Trim());
+            Assert.Equal("sp", saved.SelectSingleNode("/config/@kind").Value);
+            Assert.Equal(new[] { "1", "a & b" }, saved.SelectNodes("/config/proc/@*").Cast<System.Xml.XmlNode>().Select(n => n.Value));
+            Assert.Equal("", saved.SelectSingleNode("/config/proc").InnerText.Trim());
             Assert.Equal(new[] { "x", "y" }, saved.SelectNodes("/config/params/param").Cast<System.Xml.XmlNode>().Select(n => n.InnerText.Trim()));
             Assert.Equal("<?xml version=\"1.0\"?>", saved.FirstChild.OuterXml);
             Assert.Equal(output, Field<TextBox>("txtFilename").Text);
-            Assert.Equal("<config>", Tree.Nodes[0].Nodes[1].Text);
+            Assert.Equal("ATTRIBUTE: kind", Tree.Nodes[0].Nodes[1].Nodes[0].Text);
             Assert.Single(messages);
             Assert.Contains("saved successfully", messages[0]);
         }
 
         [Fact]
-        public void SaveWritesLeavesVerbatim()
+        public void SaveKeepsCommentsClosesEmptyElementsAndEscapesText()
         {
-            Open("<a><!--c--><b>t</b></a>");
+            Open("<a><!--c--><b>t &amp; u</b><e/></a>");
             string output = Path.Combine(dir, "out.xml");
             Save(output);
-            Assert.Equal(new[] { "<a>", "<!--c-->", "<b>", "t", "</b>", "</a>" }, File.ReadAllLines(output));
+            Assert.Equal(new[] { "<a>", "<!--c-->", "<b>", "t &amp; u", "</b>", "<e/>", "</a>" }, File.ReadAllLines(output));
         }
 
         [Fact]
