@@ -141,11 +141,10 @@ namespace XMLEditor
         #region UI-Events
         private void btnReload_Click(object sender, EventArgs e)
         {
-            // Clearing the box raises TextChanged with an empty path, which returns without
-            // loading. The reload then reads the file named by LastFile, which for gzip files is
-            // the already decompressed .xml.
+            // The box keeps the file name, for saving. LoadFile unpacks a gzip file again, as
+            // saving packed its .xml away.
             _xmlFile = new XmlDocument();
-            this.tbCurrentFile.Text = "";
+            LoadFile(_settings.LastFile);
             LoadXMLFile();
             DGVNodesFill();
 
@@ -204,14 +203,15 @@ namespace XMLEditor
             //Wenn es sich um ein zip-file(.gz) handelt, muss gziped werden, damit der _xmlFile geladen werden kann.
             //der filename bleibt allerdings unberührt, da dieser für das saven später gebraucht wird
             _isGZIP = file.Extension.ToUpper() == ".GZ";
-            // gzip -d replaces the .gz with the decompressed file. The copy to ".bak" lets the
-            // compressed file be restored afterwards, so the .gz stays on disk next to the .xml.
+            // gzip -d replaces the .gz with the decompressed file. The copy to ".tmp" (".bak" is
+            // the backup that saving writes) lets the compressed file be restored afterwards, so
+            // the .gz stays on disk next to the .xml.
             if (_isGZIP)
             {
                 string tempFileName = fileName;
-                if (File.Exists(tempFileName + ".bak"))
-                    File.Delete(tempFileName + ".bak");
-                File.Copy(tempFileName, tempFileName + ".bak");
+                if (File.Exists(tempFileName + ".tmp"))
+                    File.Delete(tempFileName + ".tmp");
+                File.Copy(tempFileName, tempFileName + ".tmp");
 
                 //the second argument for gzip.exe
                 string argument = "";
@@ -234,8 +234,8 @@ namespace XMLEditor
                 while (!gzip.HasExited)
                     Thread.Sleep(100);
                 if (!File.Exists(tempFileName))
-                    File.Copy(tempFileName + ".bak", tempFileName);
-                File.Delete(tempFileName + ".bak");
+                    File.Copy(tempFileName + ".tmp", tempFileName);
+                File.Delete(tempFileName + ".tmp");
 
                 //prepare fileName to show corresponding xml-File. ForLoading.
                 string loadedFile = fileName.Replace(".xml.gz", ".xml");
@@ -267,6 +267,7 @@ namespace XMLEditor
                 fileName += ".gz";
             }
             _settings.AddToLastFiles(fileName);
+            this.cmbReview.Items.Clear();
             this.cmbReview.Items.AddRange(_settings.GetLastFiles().ToArray());
             // Modified paths move into the settings before the backup question, so they are kept
             // and cleared even when the user cancels.
@@ -291,10 +292,8 @@ namespace XMLEditor
                 }
             }
 
-            // The document is replaced by an empty one after saving, so the grids must be refilled
-            // by reloading before further work.
+            // The saved document stays loaded, so work and saving can go on.
             _xmlFile.Save(pureFileName);
-            _xmlFile = new XmlDocument();
             if (_isGZIP)
             {
                 //Gzip befindet sich im StartUp-Ordner
@@ -373,20 +372,24 @@ namespace XMLEditor
         /// </summary>
         private void SearchXMLFile()
         {
-            // The search covers only the subtree of the node selected in dgvNodes, using
-            // case-sensitive substring matches on names and text.
-            string sequenze = dgvNodes.SelectedRows[0].Cells["Nodesequenze"].Value.ToString();
-            string parentXPath = dgvNodes.SelectedRows[0].Cells["xPath"].Value.ToString();
+            // The search covers only the subtree of the current node, using case-sensitive
+            // substring matches on names and text.
+            string sequenze;
+            string parentXPath;
 
             string match = tbSearch.Text;
 
-            XmlNode current = EvaluateXnCurrent(parentXPath, sequenze);
+            XmlNode current = _xnCurrent;
             List<XmlNode> results = searchNodes(current, match);
             // A single hit navigates at once. Any other count, including none, opens the selection
             // window, and the timer picks up the choice from it.
             if (results.Count == 1)
             {
-                sequenze = EvaluateXnCurrentSequenze(results[0]);
+                // A leaf hit is shown as a value row of its parent, as in the selection window.
+                XmlNode wantedNode = results[0];
+                if (wantedNode.FirstChild != null && wantedNode.FirstChild.FirstChild == null)
+                    wantedNode = wantedNode.ParentNode;
+                sequenze = EvaluateXnCurrentSequenze(wantedNode);
                 parentXPath = EvaluateParentxPath(sequenze);
                 DGVNodesAndValuesUpdate(parentXPath, sequenze);
                 return;
@@ -540,7 +543,7 @@ namespace XMLEditor
         private void btnChildNode_Click(object sender, EventArgs e)
         {
             //Wenn der Knoten keine gültigen Kindknoten hat, ändert sich nichts
-            if (_xnCurrent.FirstChild.FirstChild == null)
+            if (_xnCurrent.FirstChild == null)
                 return;
             XmlNode childNode = _xnCurrent.FirstChild;
             bool success = false;
@@ -548,9 +551,9 @@ namespace XMLEditor
             {
                 if (childNode == null)
                     return;
-                // Skips leaves and moves on to the next sibling, because only nodes with element
-                // children can become the current node.
-                if (childNode.FirstChild.InnerXml == null || childNode.FirstChild.InnerXml == "")
+                // Skips leaves, comments and empty elements and moves on to the next sibling,
+                // because only nodes with element children can become the current node.
+                if (childNode.FirstChild == null || childNode.FirstChild.InnerXml == "")
                     childNode = childNode.NextSibling;
                 else
                 {
@@ -574,7 +577,7 @@ namespace XMLEditor
                 if (previousNode == null)
                     return;
                 // Same rule as moving to a child: leaf siblings are passed over.
-                if (previousNode.FirstChild.InnerXml == null || previousNode.FirstChild.InnerXml == "")
+                if (previousNode.FirstChild == null || previousNode.FirstChild.InnerXml == "")
                     previousNode = previousNode.PreviousSibling;
                 else
                 {
@@ -598,7 +601,7 @@ namespace XMLEditor
                 if (nextNode == null)
                     return;
                 // Same rule as moving to a child: leaf siblings are passed over.
-                if (nextNode.FirstChild.InnerXml == null || nextNode.FirstChild.InnerXml == "")
+                if (nextNode.FirstChild == null || nextNode.FirstChild.InnerXml == "")
                     nextNode = nextNode.NextSibling;
                 else
                 {
@@ -668,12 +671,10 @@ namespace XMLEditor
         /// </summary>
         private void DGVNodesFill()
         {
-            // Index 1 is taken as the root element, which holds when the XML declaration comes
-            // first. A document with only one top-level node yields null here, and the grids stay
-            // empty.
-            XmlNode rootNode = _xmlFile.ChildNodes[1];
+            // The document element is the root, whatever declaration or comments come before it.
+            XmlNode rootNode = _xmlFile.DocumentElement;
             if (rootNode != null)
-                this.DGVNodesAndValuesUpdate(rootNode.Name, "1");
+                this.DGVNodesAndValuesUpdate(rootNode.Name, EvaluateXnCurrentSequenze(rootNode));
         }
 
         /// <summary>
@@ -978,15 +979,23 @@ namespace XMLEditor
                 return;
             //Werte vorbereiten, um Node zu finden
             string xPath = dgvNodeValues.Rows[e.RowIndex].Cells["xPath"].Value.ToString();
-            // When several nodes share the same path text, the row's sequence picks the one
-            // actually edited. Only edits with a unique path are recorded for the history, so
-            // every recorded path resolves again later.
-            XmlNodeList saveNodeCollection = _xmlFile.SelectNodes(xPath);
+            // When the path does not compile (several attributes) or does not name exactly one
+            // node, the row's sequence picks the one actually edited. Only edits with a unique
+            // path are recorded for the history, so every recorded path resolves again later.
+            XmlNodeList saveNodeCollection;
+            try
+            {
+                saveNodeCollection = _xmlFile.SelectNodes(xPath);
+            }
+            catch
+            {
+                saveNodeCollection = null;
+            }
             XmlNode saveNode;
             string sequenze;
             string[] array;
             //Falls mehrere Knoten gefunden werden, wird manuell mit der Sequenz der match ermittelt
-            if (saveNodeCollection.Count > 1)
+            if (saveNodeCollection == null || saveNodeCollection.Count != 1)
             {
                 sequenze = dgvNodeValues.Rows[e.RowIndex].Cells["Nodesequenze"].Value.ToString();
 

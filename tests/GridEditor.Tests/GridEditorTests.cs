@@ -62,6 +62,15 @@ namespace XMLEditor.Tests
             typeof(DataGridView).GetMethod(on, BindingFlags.NonPublic | BindingFlags.Instance, null, new[] { typeof(DataGridViewCellEventArgs) }, null)
                 .Invoke(grid, new object[] { new DataGridViewCellEventArgs(column, row) });
 
+        /// <summary>Clicks a grid row with the mouse: Mono raises CellClick on mouse down, then selects by row index.</summary>
+        static void Press(DataGridView grid, int row)
+        {
+            var r = grid.GetCellDisplayRectangle(2, row, false);
+            foreach (string on in new[] { "OnMouseDown", "OnMouseUp" })
+                typeof(DataGridView).GetMethod(on, BindingFlags.NonPublic | BindingFlags.Instance)
+                    .Invoke(grid, new object[] { new MouseEventArgs(MouseButtons.Left, 1, r.X + 5, r.Y + 5, 0) });
+        }
+
         /// <summary>Answers the next dialog by its button; a file dialog first gets the file name, and look sees it.</summary>
         static void Answer(string button, string fileName = null, Action<Form> look = null)
         {
@@ -129,6 +138,7 @@ namespace XMLEditor.Tests
         [Fact]
         public void OpensTypedPathGzThroughOpenButtonAndRecentFile()
         {
+            File.WriteAllText(xml, Doc.Replace("<?xml version=\"1.0\"?>", ""));
             XMLEditor f = Start(xml);
             Assert.Equal(new[] { "Save", "Player", "Enemy" }, Column(f, "dgvNodes", "Nodename"));
 
@@ -139,17 +149,19 @@ namespace XMLEditor.Tests
             Assert.Equal("Save", Xml(f).DocumentElement.Name);
             Assert.True(File.Exists(gz));
 
-            File.WriteAllText(xml, Doc.Replace("Alice", "Carol"));
+            File.WriteAllText(xml, Doc.Replace("Alice", "Carol").Replace("?><Save", "?><!--c--><Save"));
             ComboBox recent = Get<ComboBox>(f, "cmbReview");
             recent.Items.Add(xml);
             Answer("Yes");
             recent.SelectedIndex = 0;
             Assert.Equal("Carol", Xml(f).SelectSingleNode("Save/Player/Name").InnerText);
+            Assert.Equal(new[] { "Save", "Player", "Enemy" }, Column(f, "dgvNodes", "Nodename"));
         }
 
         [Fact]
-        public void BrowsesWithRowClickAndButtons()
+        public void BrowsesWithRowClickAndButtonsPassingCommentsAndEmptyElements()
         {
+            File.WriteAllText(xml, Doc.Replace("<Player>", "<!--c--><Player>").Replace("<Enemy>", "<x/><Enemy>"));
             XMLEditor f = Start(xml);
             Raise(Get<DataGridView>(f, "dgvNodes"), "OnCellClick", 2, 1);
             Assert.Equal(new[] { "Save", "Player", "Ship  class='frigate'" }, Column(f, "dgvNodes", "Nodename"));
@@ -164,15 +176,15 @@ namespace XMLEditor.Tests
             Assert.Equal("Player", Current(f));
             Click(f, "btnParentNode");
             Assert.Equal("Save", Current(f));
+            Click(f, "btnChildNode");
+            Assert.Equal("Player", Current(f));
         }
 
         [Fact]
-        public void EditsContentAndRenamesWithAttributes()
+        public void EditsContentAndRenamesWithAttributesUnderSeveralAttributes()
         {
+            File.WriteAllText(xml, Doc.Replace("<Name>Alice", "<Name old=\"1\">Alice").Replace("<Player>", "<Player a=\"1\" b=\"2\">"));
             XMLEditor f = Start(xml);
-            File.WriteAllText(xml, Doc.Replace("<Name>Alice", "<Name old=\"1\">Alice"));
-            Get<TextBox>(f, "tbCurrentFile").Text = "";
-            Get<TextBox>(f, "tbCurrentFile").Text = xml;
             Raise(Get<DataGridView>(f, "dgvNodes"), "OnCellClick", 2, 1);
             DataGridView values = Get<DataGridView>(f, "dgvNodeValues");
             values.Rows[1].Cells["Content"].Value = "555";
@@ -183,30 +195,31 @@ namespace XMLEditor.Tests
         }
 
         [Fact]
-        public void SearchesOneHitAndChoosesAmongSeveral()
+        public void SearchesBelowClickedRowOneLeafHitAndChoosesAmongSeveral()
         {
             XMLEditor f = Start(xml);
-            Get<TextBox>(f, "tbSearch").Text = "Hull";
-            Click(f, "btnSearch");
-            Assert.Equal("Hull", Current(f));
-
-            Raise(Get<DataGridView>(f, "dgvNodes"), "OnCellClick", 2, 0);
+            Press(Get<DataGridView>(f, "dgvNodes"), 2);
             TextBox search = Get<TextBox>(f, "tbSearch");
             search.Text = "Gold";
+            Click(f, "btnSearch");
+            Assert.Equal("Enemy", Current(f));
+
+            Press(Get<DataGridView>(f, "dgvNodes"), 0);
             typeof(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(search, new object[] { new KeyEventArgs(Keys.Return) });
             SelectNode sn = Application.OpenForms.OfType<SelectNode>().Single();
             Assert.Equal(new[] { "<Gold>100</Gold>", "<Gold>20</Gold>" }, Column(sn, "dgvMatches", "Nodename"));
-            Raise(Get<DataGridView>(sn, "dgvMatches"), "OnCellClick", 2, 1);
-            Until(() => Current(f) == "Enemy");
+            Raise(Get<DataGridView>(sn, "dgvMatches"), "OnCellClick", 2, 0);
+            Until(() => Current(f) == "Player");
             sn.Close();
         }
 
         [Fact]
-        public void SavesWithBackupQuestionAndPacksGz()
+        public void SavesTwiceWithBackupQuestionPacksGzReloadsAndSavesAgain()
         {
             XMLEditor f = Start(xml);
-            Raise(Get<DataGridView>(f, "dgvNodes"), "OnCellClick", 2, 1);
-            Get<DataGridView>(f, "dgvNodeValues").Rows[1].Cells["Content"].Value = "555";
+            DataGridView nodes = Get<DataGridView>(f, "dgvNodes"), values = Get<DataGridView>(f, "dgvNodeValues");
+            Raise(nodes, "OnCellClick", 2, 1);
+            values.Rows[1].Cells["Content"].Value = "555";
             Answer("Cancel");
             Click(f, "btnSave");
             Assert.Equal(Doc, File.ReadAllText(xml));
@@ -216,18 +229,33 @@ namespace XMLEditor.Tests
             Click(f, "btnSave");
             Assert.Equal(Doc, File.ReadAllText(xml + ".bak"));
             Assert.Contains("<Gold>555</Gold>", File.ReadAllText(xml));
-            Assert.Contains(xml, Get<ComboBox>(f, "cmbReview").Items.Cast<string>());
+            Raise(nodes, "OnCellClick", 2, 2);
+            values.Rows[0].Cells["Content"].Value = "9";
+            Answer("No");
+            Click(f, "btnSave");
+            Assert.Contains("<Hull>9</Hull>", File.ReadAllText(xml));
+            Assert.Equal(new[] { xml }, Get<ComboBox>(f, "cmbReview").Items.Cast<string>());
 
             string gz = Gz("game.xml.gz");
+            File.WriteAllText(gz + ".bak", "kept");
             Get<TextBox>(f, "tbCurrentFile").Text = gz;
-            Get<DataGridView>(f, "dgvNodeValues").Rows.Clear();
-            Raise(Get<DataGridView>(f, "dgvNodes"), "OnCellClick", 2, 2);
-            Get<DataGridView>(f, "dgvNodeValues").Rows[0].Cells["Content"].Value = "Zed";
+            Assert.Equal("kept", File.ReadAllText(gz + ".bak"));
+            Raise(nodes, "OnCellClick", 2, 2);
+            values.Rows[0].Cells["Content"].Value = "Zed";
             Answer("No");
             Click(f, "btnSave");
             string plain = Path.Combine(dir, "game.xml");
             Until(() => !File.Exists(plain) && File.Exists(gz));
             Assert.Contains("<Name>Zed</Name>", Unzip(gz));
+
+            Click(f, "btnReload");
+            Assert.Equal("Zed", Xml(f).SelectSingleNode("Save/Enemy/Name").InnerText);
+            Raise(nodes, "OnCellClick", 2, 2);
+            values.Rows[1].Cells["Content"].Value = "21";
+            Answer("No");
+            Click(f, "btnSave");
+            Until(() => !File.Exists(plain));
+            Assert.Contains("<Gold>21</Gold>", Unzip(gz));
         }
 
         [Fact]
