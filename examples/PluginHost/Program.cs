@@ -5,6 +5,7 @@ using System.Windows.Forms;
 using Dorvevia.QTP.XmlEditor;
 using ExposeInterfacesLib;
 using MicSetObjLib;
+using XMLExtendedDataIfsLib;
 
 // The host's part: it makes the editor dialog, hands it the XML of the file named on the command
 // line, shows it and reads the results back through XmlEditorFormIfs.
@@ -56,6 +57,7 @@ static class Program
         Button ok = new Button { Text = "OK", Dock = DockStyle.Bottom, DialogResult = DialogResult.OK };
         host.Controls.AddRange(new Control[] { editor, other, ok });
         editor.SetRack(rack);
+        other.SetRack(rack);
         editor.LoadXml(File.ReadAllText(sFile));
         other.LoadXml(editor.GetTagData());
         editor.Sync(other);
@@ -63,12 +65,41 @@ static class Program
         if (host.ShowDialog() == DialogResult.OK)
         {
             editor.FinalApply();
+            other.FinalApply();
         }
         string sXml;
         editor.GetXmlData(out sXml);
         Console.WriteLine("EnvVarsDirty: " + setting["EnvVarsDirty"]);
         Console.WriteLine(sXml);
+        PrintChecks(editor.GetTagData(), "");
         host.Dispose();
         return 0;
+    }
+
+    // What the host reads back from the tag data: each element's checks, its attributes' and its
+    // value's flags and parameters, then its children's.
+    static void PrintChecks(IXMLTagData tag, string sIndent)
+    {
+        string sChildType = null;
+        int nNumOfChilds = 0;
+        object o = null;
+        tag.GetChildTagsInfo(ref sChildType, ref nNumOfChilds);
+        Console.WriteLine(sIndent + ((XMLDataIfsLib.IXMLElemIfs)tag.XMLElemIfs).ElementName() + ": Check=" + tag.Check + " CheckNumOfAttrs=" + tag.GetCheckNumOfAttrs()
+            + " CheckChildTags=" + tag.GetCheckChildTags() + " ChildType=" + sChildType + " NumOfChilds=" + nNumOfChilds);
+        for (int i = 0; i < tag.NumOfAttrs; i++)
+        {
+            tag.GetAttr(i, ref o);
+            IXMLAttrData attr = (IXMLAttrData)o;
+            Console.WriteLine(sIndent + "  @" + attr.AttrName + ": Flags=" + attr.Flags + " ParamCommand=" + attr.ParamCommand);
+        }
+        tag.GetTagValue(ref o);
+        IXMLTagData value = o as IXMLTagData;
+        if (value != null)
+            Console.WriteLine(sIndent + "  value: Check=" + value.Check + " Flags=" + value.Flags + " ParamCommand=" + value.ParamCommand);
+        for (int i = 0; i < tag.NumOfChilds; i++)
+        {
+            tag.GetChild(i, ref o);
+            PrintChecks((IXMLTagData)o, sIndent + "  ");
+        }
     }
 }

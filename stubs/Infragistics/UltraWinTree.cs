@@ -409,6 +409,8 @@ namespace Infragistics.Win.UltraWinTree
                 if (!extend || (m_selected.Count > 0 && m_selected[0].Parent != node.Parent))
                     foreach (UltraTreeNode n in m_selected) { m_selected.RemoveNode(n); n.m_selected = false; n.ApplyLook(); }
                 if (!node.m_selected) m_selected.AddNode(node);
+                // The TreeView's own selected node follows, as a click on that node raises no selection.
+                if (!extend && SelectedNode != node) { m_quietSelect++; try { SelectedNode = node; } finally { m_quietSelect--; } }
             }
             else
             {

@@ -174,6 +174,19 @@ namespace Plugin.Tests
         }
 
         [Fact]
+        public void ValueCellButtonParameterizesTheAttribute()
+        {
+            var e = Open(false);
+            UltraTreeNode item = Select(e, 0);
+            DataGridView grid = Grid(e);
+            grid.CurrentCell = grid.Rows[0].Cells["Value"];
+            Answer(true, () => Click(grid.Controls.OfType<Button>().Single(b => b.Visible)));
+            object attr = null;
+            ((IXMLTagData)item.Tag).GetAttrByName("id", ref attr);
+            Assert.Equal("attribute_id", ((IXMLAttrData)attr).ParamCommand);
+        }
+
+        [Fact]
         public void SyncKeepsTwoEditorsSelectionsInStep()
         {
             var first = Open(false);

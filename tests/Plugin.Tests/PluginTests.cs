@@ -272,12 +272,15 @@ namespace Plugin.Tests
         public void AddChildInsertSiblingAddValueAndRefusedName()
         {
             Open(Xml);
+            Select(N(0)).Expanded = true;
+            Do(() => Btn("btnAddChild").PerformClick(), Type("txtName", "isbn"));
+            Assert.Equal(new[] { "title", "price", "isbn" }, N(0).Nodes.Cast<UltraTreeNode>().Select(n => n.Text));
             Select(N(1));
             Do(() => Btn("btnAddChild").PerformClick(), Type("txtName", "page"));
             Do(() => Menu("miInsertChild"), Type("txtName", "shelf"));
             Select(N(1, 0));
             Btn("btnAddValue").PerformClick();
-            Assert.Equal("<?xml version=\"1.0\"?><!--top--><catalog v=\"2\"><book id=\"b1\" lang=\"en\"><title>T1</title><price>9</price></book><book id=\"b2\"><page>New Value</page></book><shelf /></catalog>", Data);
+            Assert.Equal("<?xml version=\"1.0\"?><!--top--><catalog v=\"2\"><book id=\"b1\" lang=\"en\"><title>T1</title><price>9</price><isbn /></book><book id=\"b2\"><page>New Value</page></book><shelf /></catalog>", Data);
             Do(() => Btn("btnAddChild").PerformClick(), Type("txtName", "a b"), Answer("OK"));
             Assert.Equal("Cannot add the child element.", messages.Single());
             Assert.DoesNotContain("a b", Data);
@@ -294,7 +297,10 @@ namespace Plugin.Tests
             EditCell(2, "Attribute", "year");
             EditCell(2, "Value", "2020");
             LeaveRow();
-            EditCell(1, "Value", "b9");
+            Grid.CurrentCell = Grid.Rows[1].Cells[2];
+            Call(Grid, "ProcessDataGridViewKey", new KeyEventArgs(Keys.Return));
+            Grid.EditingControl.Text = "b9";
+            Grid.EndEdit();
             LeaveRow();
             Assert.Contains("<book id=\"b9\" lang=\"en\" year=\"2020\"><title>T2</title>", Data);
             Grid.CurrentCell = Grid.Rows[0].Cells[2];
@@ -373,7 +379,9 @@ namespace Plugin.Tests
             object b1 = null, title = null, attr = null;
             Root.GetChild(0, ref b1);
             Assert.Equal(1, ((IXMLTagData)b1).Check);
+            Select(N(1));
             Btn("btnSelectAll").PerformClick();
+            Assert.Equal("b2", Grid.Rows[0].Cells[2].Value);
             ((IXMLTagData)b1).GetChild(0, ref title);
             ((IXMLTagData)b1).GetAttr(0, ref attr);
             Assert.Equal(new[] { 1, 1, 8 }, new[] { Root.Check, ((IXMLTagData)title).Check, ((IXMLAttrData)attr).Flags & 8 });

@@ -445,8 +445,8 @@ namespace Dorvevia.QTP.XmlEditor
 				if (this.SelectedNode  != null)
 				{
 					this.ClearAttributesGrid();
-					this.UpdateAppearance(this.SelectedNode, xmlTagData);
-					UpdateAttributeGrid(Controller.GetAttributesList(xmlTagData));
+					this.UpdateAppearance(this.SelectedNode, this.SelectedNode.Tag as XMLExtendedDataIfsLib.IXMLTagData);
+					UpdateAttributeGrid(Controller.GetAttributesList(this.SelectedNode.Tag as XMLExtendedDataIfsLib.IXMLTagData));
 				}
 			}
 		}
@@ -471,8 +471,8 @@ namespace Dorvevia.QTP.XmlEditor
 			if (this.SelectedNode  != null)
 			{
 				this.ClearAttributesGrid();
-				this.UpdateAppearance(this.SelectedNode, xmlTagData);
-				UpdateAttributeGrid(Controller.GetAttributesList(xmlTagData));
+				this.UpdateAppearance(this.SelectedNode, this.SelectedNode.Tag as XMLExtendedDataIfsLib.IXMLTagData);
+				UpdateAttributeGrid(Controller.GetAttributesList(this.SelectedNode.Tag as XMLExtendedDataIfsLib.IXMLTagData));
 			}
 		}
 

@@ -915,13 +915,10 @@ namespace Dorvevia.QTP.XmlEditor
                 {
                     throw new XmlEditorException(eEditorErrors.GeneralError);
                 }
-                object vValue = null;
-                XMLExtendedDataIfsLib.IXMLTagData tag = parentNode.Tag as XMLExtendedDataIfsLib.IXMLTagData;
-                tag.GetTagValue(ref vValue);
 
-                // When the parent has a value, its value node stays at index 0 and the new element
-                // goes to index 1. Otherwise the new element goes first.
-                UltraTreeNode node = CreateNewNode(parentNode.Nodes, vValue == null ? 0 : 1, xmlElem.ElementName(), tagNode);
+                // The new element goes last, after the value node and the other children, where the
+                // document appends it.
+                UltraTreeNode node = CreateNewNode(parentNode.Nodes, -1, xmlElem.ElementName(), tagNode);
                 node.Override.NodeAppearance = XmlTreeView.Appearances["Node"];
 
                 parentNode.Expanded = true;
