@@ -381,8 +381,9 @@ namespace XMLEditor
 					nodeText = tNode.Text.Replace("<", "");
 					nodeText = nodeText.Replace(">", "");
 				}
-				// A childless element is written closed, comments and declarations verbatim,
-				// values escaped.
+				// A childless element is written closed, comments and declarations verbatim, each on
+				// its own line; a value is written escaped with no line break, right up to its
+				// element's closing tag.
 				if (tNode.GetNodeCount(true) == 0)
 				{
 					if (tNode.Text.StartsWith("<?") || tNode.Text.StartsWith("<!"))
@@ -390,18 +391,19 @@ namespace XMLEditor
 					else if (tNode.Text.StartsWith("<"))
 						sw.WriteLine("<" + nodeText + "/>");
 					else
-						sw.WriteLine(SecurityElement.Escape(tNode.Text));
+						sw.Write(SecurityElement.Escape(tNode.Text));
 				}
 				else
 				{
 					// A node with children gets its opening tag here, with its ATTRIBUTE children as
-					// name="value"; the nested call writes its closing tag from nodeTextCloser.
+					// name="value" and no line break, so a value follows it directly; the nested call
+					// writes its closing tag from nodeTextCloser.
 					string attributes = "";
 					foreach (TreeNode attribute in tNode.Nodes)
 						if (attribute.Text.StartsWith("ATTRIBUTE: "))
 							attributes += " " + attribute.Text.Substring(11) + "=\"" + SecurityElement.Escape(attribute.Nodes[0].Text) + "\"";
 					if (nodeText != "")
-						sw.WriteLine("<" + nodeText + attributes + ">");
+						sw.Write("<" + nodeText + attributes + ">");
 				}
 				
 				if (tNode.GetNodeCount(true) > 0)

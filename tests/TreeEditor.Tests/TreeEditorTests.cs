@@ -189,13 +189,16 @@ namespace XMLEditor.Tests
             saved.Load(output);
             Assert.Equal("sp", saved.SelectSingleNode("/config/@kind").Value);
             Assert.Equal(new[] { "1", "a & b" }, saved.SelectNodes("/config/proc/@*").Cast<System.Xml.XmlNode>().Select(n => n.Value));
-            Assert.Equal("", saved.SelectSingleNode("/config/proc").InnerText.Trim());
-            Assert.Equal(new[] { "x", "y" }, saved.SelectNodes("/config/params/param").Cast<System.Xml.XmlNode>().Select(n => n.InnerText.Trim()));
+            Assert.Equal("", saved.SelectSingleNode("/config/proc").InnerText);
+            Assert.Equal(new[] { "x", "y" }, saved.SelectNodes("/config/params/param").Cast<System.Xml.XmlNode>().Select(n => n.InnerText));
             Assert.Equal("<?xml version=\"1.0\"?>", saved.FirstChild.OuterXml);
             Assert.Equal(output, Field<TextBox>("txtFilename").Text);
             Assert.Equal("ATTRIBUTE: kind", Tree.Nodes[0].Nodes[1].Nodes[0].Text);
             Assert.Single(messages);
             Assert.Contains("saved successfully", messages[0]);
+            string again = Path.Combine(dir, "again.xml");
+            Save(again);
+            Assert.Equal(File.ReadAllText(output), File.ReadAllText(again));
         }
 
         [Fact]
@@ -204,7 +207,7 @@ namespace XMLEditor.Tests
             Open("<a><!--c--><b>t &amp; u</b><e/></a>");
             string output = Path.Combine(dir, "out.xml");
             Save(output);
-            Assert.Equal(new[] { "<a>", "<!--c-->", "<b>", "t &amp; u", "</b>", "<e/>", "</a>" }, File.ReadAllLines(output));
+            Assert.Equal(new[] { "<a><!--c-->", "<b>t &amp; u</b>", "<e/>", "</a>" }, File.ReadAllLines(output));
         }
 
         [Fact]
