@@ -32,7 +32,7 @@ namespace XmlEditor
     {
         static Dictionary<string, string> _dicValuesByTheirVariableNames = new Dictionary<string, string>();
 
-        static void Main(string[] args)
+        static int Main(string[] args)
         {
             try
             {
@@ -72,7 +72,7 @@ namespace XmlEditor
                 {
                     if (!string.IsNullOrWhiteSpace(strLine) && !strLine.Trim().StartsWith("#"))
                     {
-                        // A line without ":=:" throws at index 1 below, and the empty catch then
+                        // A line without ":=:" throws at index 1 below, and the catch then
                         // stops the run before Save.
                         string[] strKeyAndValue = strLine.Split(new string[] { ":=:" }, StringSplitOptions.None).Select(x => x.Trim()).ToArray();
                         XmlNode xnLoop = xdFile.DocumentElement.SelectSingleNode(strKeyAndValue[0]);
@@ -84,8 +84,9 @@ namespace XmlEditor
                             if (strPaths[strPaths.Length - 1].StartsWith("@"))
                             {
                                 // Drops the last step and its '/' to get the owner element; e.g.
-                                // "a/b/@c" (7 chars) minus "@c" (2) minus 1 gives "a/b".
-                                xnLoop = xdFile.DocumentElement.SelectSingleNode(strKeyAndValue[0].Substring(0, strKeyAndValue[0].Length - strPaths[strPaths.Length - 1].Length - 1));
+                                // "a/b/@c" (7 chars) minus "@c" (2) minus 1 gives "a/b". A path with
+                                // no '/' ("@c") names an attribute of the document element itself.
+                                xnLoop = strPaths.Length == 1 ? xdFile.DocumentElement : xdFile.DocumentElement.SelectSingleNode(strKeyAndValue[0].Substring(0, strKeyAndValue[0].Length - strPaths[strPaths.Length - 1].Length - 1));
                                 if (xnLoop != null)
                                 {
                                     // Creates the attribute empty so the XPath lookup can find it
@@ -118,9 +119,13 @@ namespace XmlEditor
 
                 // Saving only happens when every line succeeded, since any exception skips it.
                 xdFile.Save(strXMLFILEpath);
+                return 0;
             }
-            catch
+            catch (Exception ex)
             {
+                // The error is told and the exit code says the file was not saved.
+                Console.Error.WriteLine(ex.Message);
+                return 1;
             }
         }
     }

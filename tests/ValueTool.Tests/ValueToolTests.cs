@@ -10,9 +10,11 @@ namespace XmlEditor.Tests
     public class ValueToolTests
     {
         const string Xml = "<heads><head name=\"A\"><size>10</size><depth>1:0</depth></head></heads>";
+        int exitCode;
+        readonly StringWriter error = new StringWriter();
 
         // Runs the tool's Main on a values file and a target file in a temp folder; returns the target's text.
-        static string Run(string lines, params string[] pairs)
+        string Run(string lines, params string[] pairs)
         {
             Assembly tool = Assembly.Load("ValueTool");
             // Main keeps the argument names in a static table; each run starts with it empty, as a new process does.
@@ -28,7 +30,10 @@ namespace XmlEditor.Tests
                 args[0] = txt;
                 args[1] = xml;
                 pairs.CopyTo(args, 2);
-                tool.EntryPoint.Invoke(null, new object[] { args });
+                TextWriter stderr = Console.Error;
+                Console.SetError(error);
+                try { exitCode = (int)tool.EntryPoint.Invoke(null, new object[] { args }); }
+                finally { Console.SetError(stderr); }
                 return File.ReadAllText(xml);
             }
             finally { Directory.Delete(dir, true); }
@@ -48,6 +53,7 @@ namespace XmlEditor.Tests
             string xml = Run("# from the drawing\n\nhead[@name='A']/size:=:%Size%\n  # head/size:=:0\n", "Size:=:12");
             Assert.Equal("12", At(xml, "head/size"));
             Assert.Equal("1:0", At(xml, "head/depth"));
+            Assert.Equal(0, exitCode);
         }
 
         [Fact]
@@ -62,6 +68,7 @@ namespace XmlEditor.Tests
         public void MissingAttributeIsCreated()
         {
             Assert.Equal("red", At(Run("head/@color:=:red"), "head/@color"));
+            Assert.Equal("2", At(Run("@ver:=:2"), "@ver"));
         }
 
         [Fact]
@@ -76,6 +83,8 @@ namespace XmlEditor.Tests
         public void AnErrorSavesNothing(string lines, params string[] pairs)
         {
             Assert.Equal(Xml, Run(lines, pairs));
+            Assert.Equal(1, exitCode);
+            Assert.NotEqual("", error.ToString());
         }
     }
 }
