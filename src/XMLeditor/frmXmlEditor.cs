@@ -84,15 +84,18 @@ namespace XMLEditor
 				this.txtHiddenSelected.Text = e.Node.Text;							
                 this.txtSelectedNode.Text = e.Node.Text;
 
-				// Rebuilt on each right click and attached to the whole tree, replacing the
-				// previous menu.
-				ContextMenuStrip menustrip = new ContextMenuStrip();
-				ToolStripMenuItem menuItemAddNode = new ToolStripMenuItem("Add Node");
-				ToolStripMenuItem menuItemDeleteNode = new ToolStripMenuItem("Delete Node");
-				menuItemAddNode.Click += new EventHandler(this.menuItemAddNode_Click);
-				menuItemDeleteNode.Click += new EventHandler(this.menuItemDeleteNode_Click);
-				menustrip.Items.AddRange(new ToolStripItem[] { menuItemAddNode, menuItemDeleteNode });
-				tvXmlDisplay.ContextMenuStrip = menustrip;
+				// Built on the first right click and attached to the whole tree; later clicks
+				// reuse it, as its items act on selectedNode.
+				if (tvXmlDisplay.ContextMenuStrip == null)
+				{
+					ContextMenuStrip menustrip = new ContextMenuStrip();
+					ToolStripMenuItem menuItemAddNode = new ToolStripMenuItem("Add Node");
+					ToolStripMenuItem menuItemDeleteNode = new ToolStripMenuItem("Delete Node");
+					menuItemAddNode.Click += new EventHandler(this.menuItemAddNode_Click);
+					menuItemDeleteNode.Click += new EventHandler(this.menuItemDeleteNode_Click);
+					menustrip.Items.AddRange(new ToolStripItem[] { menuItemAddNode, menuItemDeleteNode });
+					tvXmlDisplay.ContextMenuStrip = menustrip;
+				}
 			}
 		}
 
@@ -167,9 +170,9 @@ namespace XMLEditor
 			// <Name>; values are added as typed.
 			if (this.cmbType.Text.ToLower() == "element")
 			{
-				if (newNode.Substring(0, 1) != "<")
+				if (!newNode.StartsWith("<"))
 					newNode = "<" + newNode;
-				if (newNode.Substring(newNode.Length - 1, 1) != ">")
+				if (!newNode.EndsWith(">"))
 					newNode = newNode + ">";
 			}
 			// The new node becomes the last child of the clicked node.
@@ -322,30 +325,37 @@ namespace XMLEditor
             // Overwrites any existing file and writes UTF-8 with a byte order mark; the static
             // writer is shared with parseNode.
             sw = new StreamWriter(filename, false, Encoding.UTF8);
-            System.Collections.IEnumerator ie = tvXmlDisplay.Nodes.GetEnumerator();
-
-            // Only the first top-level node is written; after a load that is the #document node.
-            if (ie.MoveNext())
+            try
             {
-                TreeNode tNode = (TreeNode)ie.Current;
-                
-                // Strip brackets, e.g. <DBConfig> gives DBConfig; the #document top node starts
-                // with neither, so only its children are written.
-                if (tNode.Text.StartsWith("<") || tNode.Text.StartsWith("?"))
-                {
-                    nodeText = tNode.Text.Replace("<", "");
-                    nodeText = nodeText.Replace(">", "");
-                }
+                System.Collections.IEnumerator ie = tvXmlDisplay.Nodes.GetEnumerator();
 
-                if (nodeText != "")
-                {    
-                    sw.WriteLine("<" + nodeText + ">");
-                }
-                    parseNode(tNode);
+                // Only the first top-level node is written; after a load that is the #document node.
+                if (ie.MoveNext())
+                {
+                    TreeNode tNode = (TreeNode)ie.Current;
+                
+                    // Strip brackets, e.g. <DBConfig> gives DBConfig; the #document top node starts
+                    // with neither, so only its children are written.
+                    if (tNode.Text.StartsWith("<") || tNode.Text.StartsWith("?"))
+                    {
+                        nodeText = tNode.Text.Replace("<", "");
+                        nodeText = nodeText.Replace(">", "");
+                    }
+
+                    if (nodeText != "")
+                    {    
+                        sw.WriteLine("<" + nodeText + ">");
+                    }
+                        parseNode(tNode);
                     
+                }
             }
-            // Closing flushes the buffer, so the file is complete before the caller reloads it.
-            sw.Close();
+            finally
+            {
+                // Closing flushes the buffer, so the file is complete before the caller reloads it;
+                // a failed write still releases the file.
+                sw.Close();
+            }
             
 
 		}
@@ -373,6 +383,8 @@ namespace XMLEditor
 			{
 
 				TreeNode tNode = (TreeNode)ie.Current;
+				// Each node's own tag name; a value has none, so no sibling's name is written for it.
+				nodeText = "";
 				// Attributes go into their element's opening tag, below, not into its content.
 				if (tNode.Text.StartsWith("ATTRIBUTE: "))
 					continue;
@@ -396,12 +408,12 @@ namespace XMLEditor
 				else
 				{
 					// A node with children gets its opening tag here, with its ATTRIBUTE children as
-					// name="value" and no line break, so a value follows it directly; the nested call
+					// name="value" (empty when its value node was deleted) and no line break, so a value follows it directly; the nested call
 					// writes its closing tag from nodeTextCloser.
 					string attributes = "";
 					foreach (TreeNode attribute in tNode.Nodes)
 						if (attribute.Text.StartsWith("ATTRIBUTE: "))
-							attributes += " " + attribute.Text.Substring(11) + "=\"" + SecurityElement.Escape(attribute.Nodes[0].Text) + "\"";
+							attributes += " " + attribute.Text.Substring(11) + "=\"" + SecurityElement.Escape(attribute.Nodes.Count > 0 ? attribute.Nodes[0].Text : "") + "\"";
 					if (nodeText != "")
 						sw.Write("<" + nodeText + attributes + ">");
 				}

@@ -147,7 +147,8 @@ namespace XMLEditor.Tests
             AddNode(root, "item", "Element");
             AddNode(root, "<done>", "Element");
             AddNode(root, "plain", "Value");
-            Assert.Equal(new[] { "<item>", "<done>", "plain" }, root.Nodes.Cast<TreeNode>().Skip(3).Select(n => n.Text));
+            AddNode(root, "", "Element");
+            Assert.Equal(new[] { "<item>", "<done>", "plain", "<>" }, root.Nodes.Cast<TreeNode>().Skip(3).Select(n => n.Text));
             Assert.False(Field<GroupBox>("gbAdd").Enabled);
         }
 
@@ -204,10 +205,13 @@ namespace XMLEditor.Tests
         [Fact]
         public void SaveKeepsCommentsClosesEmptyElementsAndEscapesText()
         {
-            Open("<a><!--c--><b>t &amp; u</b><e/></a>");
+            Open("<a x=\"1\"><!--c--><b>t &amp; u</b><e/></a>");
+            Find("1").Remove();
+            AddNode(Find("<a>"), "v", "Value");
+            AddNode(Find("v"), "f", "Element");
             string output = Path.Combine(dir, "out.xml");
             Save(output);
-            Assert.Equal(new[] { "<a><!--c-->", "<b>t &amp; u</b>", "<e/>", "</a>" }, File.ReadAllLines(output));
+            Assert.Equal(new[] { "<a x=\"\"><!--c-->", "<b>t &amp; u</b>", "<e/>", "<f/>", "</a>" }, File.ReadAllLines(output));
         }
 
         [Fact]
