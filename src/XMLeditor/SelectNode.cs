@@ -61,6 +61,9 @@ namespace XMLEditor
         /// </summary>
         private void dgvMatches_CellClick(object sender, DataGridViewCellEventArgs e) //Click event for node in datagridview
         {
+            // A click on the column header (row -1) chooses nothing.
+            if (e.RowIndex < 0)
+                return;
             string nodeseq = this.dgvMatches.Rows[e.RowIndex].Cells["Nodesequenze"].Value.ToString();
             GlobalDataContainer.Sequenze = nodeseq;
             //don't close this form! the Main Form checks if this form is still open and then closes it

@@ -968,6 +968,9 @@ namespace XMLEditor
         #region Saving
         private void dgvNodes_CellClick(object sender, DataGridViewCellEventArgs e)
         {
+            // A click on the column header (row -1) moves nowhere.
+            if (e.RowIndex < 0)
+                return;
             string xPath = dgvNodes.Rows[e.RowIndex].Cells["xPath"].Value.ToString();
             string sequenze = dgvNodes.Rows[e.RowIndex].Cells["Nodesequenze"].Value.ToString();
             this.DGVNodesAndValuesUpdate(xPath, sequenze);
@@ -1028,7 +1031,8 @@ namespace XMLEditor
                 string content = saveNode.InnerText;
                 // Splitting with an empty separator array splits on whitespace. The first token
                 // becomes the new element name and each later "name=value" token becomes an
-                // attribute. Old attributes are kept only if they are typed again.
+                // attribute, its value freed of the quotes the cell shows around it. Old attributes
+                // are kept only if they are typed again.
                 string[] splittedValues = selectionValue.Split(new char[] { }); //Attribute werden so ermittelt, siehe [AW1]
                 string innerText = splittedValues[0];
                 XmlElement xmlElement = _xmlFile.CreateElement(innerText);
@@ -1038,7 +1042,7 @@ namespace XMLEditor
                     if (splittedValues[i] == "")
                         continue;
                     string[] attr = splittedValues[i].Split("=".ToCharArray());
-                    xmlElement.SetAttribute(attr[0], attr[1]);
+                    xmlElement.SetAttribute(attr[0], attr[1].Trim('\''));
                 }
                 // The new element carries over only the old node's text, so this rename suits leaf
                 // rows, which is all this grid lists.
@@ -1053,6 +1057,9 @@ namespace XMLEditor
         /// </summary>
         private void dgvHistory_CellContentDoubleClick(object sender, DataGridViewCellEventArgs e)
         {
+            // A double click on the column header (row -1) loads nothing.
+            if (e.RowIndex < 0)
+                return;
             string xPath = dgvHistory.Rows[e.RowIndex].Cells["xPath"].Value.ToString();
             // Cuts the last step so that the parent is shown. The empty sequence tells the update
             // to derive it and to highlight the matching value row.

@@ -192,6 +192,12 @@ namespace XMLEditor.Tests
             Assert.Equal("555", Xml(f).SelectSingleNode("Save/Player/Gold").InnerText);
             XmlElement hero = (XmlElement)Xml(f).SelectSingleNode("Save/Player/*[1]");
             Assert.Equal("<Hero a=\"1\" b=\"2\">Alice</Hero>", hero.OuterXml);
+
+            // The cell as shown (quoted values); then the renamed row's path names no node.
+            Click(f, "btnNextNode");
+            values.Rows[0].Cells["Node"].Value = "Foe  n='x'";
+            values.Rows[0].Cells["Content"].Value = "Zed";
+            Assert.Equal("<Foe n=\"x\">Zed</Foe>", Xml(f).SelectSingleNode("Save/Enemy/*[1]").OuterXml);
         }
 
         [Fact]
@@ -208,6 +214,9 @@ namespace XMLEditor.Tests
             typeof(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(search, new object[] { new KeyEventArgs(Keys.Return) });
             SelectNode sn = Application.OpenForms.OfType<SelectNode>().Single();
             Assert.Equal(new[] { "<Gold>100</Gold>", "<Gold>20</Gold>" }, Column(sn, "dgvMatches", "Nodename"));
+            // A header click, as .NET reports it (row -1), chooses and moves nothing.
+            Call(sn, "dgvMatches_CellClick", null, new DataGridViewCellEventArgs(2, -1));
+            Call(f, "dgvNodes_CellClick", null, new DataGridViewCellEventArgs(2, -1));
             Raise(Get<DataGridView>(sn, "dgvMatches"), "OnCellClick", 2, 0);
             Until(() => Current(f) == "Player");
             sn.Close();
@@ -282,6 +291,7 @@ namespace XMLEditor.Tests
             DataGridView history = Get<DataGridView>(f, "dgvHistory");
             Assert.Equal(new[] { "Save -> Player -> Gold" }, Column(f, "dgvHistory", "Nodepath"));
             history.Rows[0].Selected = true;
+            Call(f, "dgvHistory_CellContentDoubleClick", null, new DataGridViewCellEventArgs(1, -1));
             Raise(history, "OnCellDoubleClick", 1, 0);
             Assert.Equal("Player", Current(f));
             DataGridView values = Get<DataGridView>(f, "dgvNodeValues");
