@@ -125,7 +125,7 @@ Namespace XMLeditor
         ''' <summary>
         ''' CFE_PROTECTED has the same value as CFM_PROTECTED, so this mask still covers protection.
         ''' </summary>
-        Private Const CFM_EFFECTS As Int32 = (CFM_BOLD Or CFM_ITALIC Or CFM_UNDERLINE Or CFM_STRIKEOUT Or CFE_PROTECTED Or CFM_LINK)
+        Private Const CFM_EFFECTS As Int32 = (CFM_BOLD Or CFM_ITALIC Or CFM_UNDERLINE Or CFM_COLOR Or CFM_STRIKEOUT Or CFE_PROTECTED Or CFM_LINK)
         Private Const CFM_ALL As Int32 = (CFM_EFFECTS Or CFM_SIZE Or CFM_FACE Or CFM_OFFSET Or CFM_CHARSET)
         Private Const CFM_EFFECTS2 As Int32 = (CFM_EFFECTS Or CFM_DISABLED Or CFM_SMALLCAPS Or CFM_ALLCAPS Or CFM_HIDDEN Or CFM_OUTLINE Or CFM_SHADOW Or CFM_EMBOSS Or CFM_IMPRINT Or CFM_DISABLED Or CFM_REVISED Or CFM_SUBSCRIPT Or CFM_SUPERSCRIPT Or CFM_BACKCOLOR)
         Private Const CFM_ALL2 As Int32 = (CFM_EFFECTS2 Or CFM_SIZE Or CFM_FACE Or CFM_OFFSET Or CFM_CHARSET Or CFM_SPACING Or CFM_WEIGHT Or CFM_KERNING Or CFM_UNDERLINETYPE Or CFM_REVAUTHOR Or CFM_LCID Or CFM_STYLE Or CFM_ANIMATION)
@@ -175,8 +175,9 @@ Namespace XMLeditor
 
             ' Ask for every attribute the structure can hold.
             Me.DefChar.dwMask = CFM_ALL2
-            ' DefChar is overwritten in place with the control's reply, dwMask included.
-            GetCharFormat(SCF_ALL, Me.DefChar)
+            ' DefChar is overwritten in place with the control's reply, dwMask included. SCF_DEFAULT
+            ' reads the default format; SCF_ALL is not valid for reading and gives the selection's.
+            GetCharFormat(SCF_DEFAULT, Me.DefChar)
         End Sub
 
         ''' <summary>初期書式を設定</summary>

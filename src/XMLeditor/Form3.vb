@@ -58,10 +58,11 @@ Public Class Form3
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         RepFlag = 0
-        ' Both boxes must be filled; on failure RepFlag keeps its new value and the form stays
-        ' open.
+        ' Both boxes must be filled; on failure RepFlag goes back to 3 (cancel), so closing the
+        ' form afterwards replaces nothing, and the form stays open.
         If TextBox1.Text = "" OrElse TextBox2.Text = "" Then
             MsgBox(fError)
+            RepFlag = 3
             Exit Sub
         End If
         FindStart = 0
@@ -74,6 +75,7 @@ Public Class Form3
         RepFlag = 1
         If TextBox1.Text = "" OrElse TextBox2.Text = "" Then
             MsgBox(fError)
+            RepFlag = 3
             Exit Sub
         End If
         FindStrings()
@@ -84,6 +86,7 @@ Public Class Form3
         RepFlag = 2
         If TextBox1.Text = "" OrElse TextBox2.Text = "" Then
             MsgBox(fError)
+            RepFlag = 3
             Exit Sub
         End If
         FindStart = 0

@@ -73,18 +73,20 @@ Public Class RuleTests
         Assert.Equal(found, f.FindText)
     End Sub
 
+    ' After the refusal the user closes the window with its close box: that reads as cancel (3).
     <Theory>
-    <InlineData("Button1", 0, "", "x")>
-    <InlineData("Button2", 1, "abc", "")>
-    <InlineData("Button3", 2, "", "")>
-    Sub Form3RefusesAnEmptyField(ByVal button As String, ByVal flag As Integer, ByVal find As String, ByVal rep As String)
+    <InlineData("Button1", "", "x")>
+    <InlineData("Button2", "abc", "")>
+    <InlineData("Button3", "", "")>
+    Sub Form3RefusesAnEmptyField(ByVal button As String, ByVal find As String, ByVal rep As String)
         Using f As New Form3
             f.Show()
             Ctl(Of TextBox)(f, "TextBox1").Text = find
             Ctl(Of TextBox)(f, "TextBox2").Text = rep
             Assert.True(Answer(Sub() Ctl(Of Button)(f, button).PerformClick()))
             Assert.False(f.IsDisposed)
-            Assert.Equal(flag, f.RepFlag)
+            f.Close()
+            Assert.Equal(3, f.RepFlag)
             Assert.Null(f.FindText)
         End Using
     End Sub
