@@ -187,6 +187,20 @@ namespace Plugin.Tests
         }
 
         [Fact]
+        public void OutputValueCellButtonParameterizesTheAttributeAndChecksItsNode()
+        {
+            var e = Open(true);
+            UltraTreeNode item = Select(e, 0);
+            DataGridView grid = Grid(e);
+            grid.CurrentCell = grid.Rows[0].Cells["Value"];
+            Answer(true, () => Click(grid.Controls.OfType<Button>().Single(b => b.Visible)));
+            object attr = null;
+            ((IXMLTagData)item.Tag).GetAttrByName("id", ref attr);
+            Assert.Equal(new object[] { "attribute_id", CheckState.Checked }, new object[] { ((IXMLAttrData)attr).ParamCommand, item.CheckedState });
+            Assert.Empty(messages);
+        }
+
+        [Fact]
         public void SyncKeepsTwoEditorsSelectionsInStep()
         {
             var first = Open(false);

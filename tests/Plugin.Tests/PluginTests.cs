@@ -247,6 +247,8 @@ namespace Plugin.Tests
             Run(() => Assert.ThrowsAny<Exception>(() => bad.LoadXml("<a><b></a>")));
             Assert.StartsWith("Cannot load the XML:", messages.Single());
             Assert.True(bad.IsDisposed);
+            Run(() => Assert.ThrowsAny<Exception>(() => form.InitFromXMLString("<a><b></a>")));
+            Assert.Equal(Xml.Replace(" />", "/>"), Data.Replace(" />", "/>"));
 
             form.Dispose();
             Open("<a/><b/>");
@@ -320,6 +322,11 @@ namespace Plugin.Tests
             Assert.Equal("Are you sure you want to delete the selected nodes?", messages.Single());
             Assert.Equal(1, Tree.Nodes[0].Nodes.Count);
             Assert.DoesNotContain("b2", Data);
+            form.Dispose();
+            Open("<r><p>t<b/></p></r>");
+            Select(N(0, 0));
+            Do(() => Btn("btnDelete").PerformClick(), Answer("Yes"));
+            Assert.Equal("<r><p><b /></p></r>", Data);
         }
 
         [Fact]
@@ -340,6 +347,13 @@ namespace Plugin.Tests
             Assert.Equal(new[] { "price", "book", "price" }, N(0).Nodes.Cast<UltraTreeNode>().Select(n => n.Text));
             Assert.Equal("Value: T1", N(1, 0, 0).Text);
             AssertInStep(Root);
+            form.Dispose();
+            Open("<r><s xmlns:p=\"u\"><x p:a=\"1\"/></s></r>");
+            Select(N(0, 0));
+            Menu("miCut");
+            Select(N());
+            Do(() => Btn("btnPaste").PerformClick(), Answer("No"));
+            Assert.Equal("<r><s xmlns:p=\"u\"><x p:a=\"1\" /></s></r>", Data);
         }
 
         [Fact]
@@ -442,6 +456,9 @@ namespace Plugin.Tests
             Assert.Contains("Paste", Enabled());
             Btn("btnPaste").PerformClick();
             Assert.Contains("<book id=\"b2\">T1</book>", Data);
+            N(1).Selected = false;
+            Ed.ReadOnly = true;
+            Assert.Equal(new[] { "ExportXML" }, Enabled());
         }
 
         [Fact]

@@ -334,18 +334,19 @@ namespace Dorvevia.QTP.XmlEditor
                 // Check if we are in the Value column of an attribute row or the ValueOfNode cell
                 if (e.Cell.Column.Key == "Value")
                 {
+                    // Let the base operate the parameterization
+                    base.AttributesGrid_ClickCellButton(sender, e);
+
                     // Fix the node in case it is not always Checked
                     UltraTreeNode selNode = this.SelectedNode;
                     if (selNode != null && 
                         selNode.CheckedState != CheckState.Checked)
                     {
                         // Output parameterization of an attribute value needs its node checked, so
-                        // the node is checked before the base opens the dialog.
+                        // the node is checked once the dialog has run: AfterCheck keeps the check
+                        // only when an attribute is now an output value.
                         selNode.CheckedState = CheckState.Checked;
                     }
-
-                    // Let the base operate the parameterization
-                    base.AttributesGrid_ClickCellButton(sender, e);
                 }
                 else if (e.Cell.Column.Key == "ValueOfNode")
                 {
@@ -402,13 +403,14 @@ namespace Dorvevia.QTP.XmlEditor
                 try
                 {
                     // NumericUpDown throws ArgumentException for a value outside Minimum and
-                    // Maximum. Maximum is then doubled, so a later count up to twice the old limit
-                    // fits.
+                    // Maximum. Maximum is then doubled (or raised to the count, if more) and the
+                    // count set.
                     this.numChildNum.Value = iChildNum;
                 }
                 catch (ArgumentException)
                 {
-                    this.numChildNum.Maximum = this.numChildNum.Maximum * 2;
+                    this.numChildNum.Maximum = Math.Max(this.numChildNum.Maximum * 2, iChildNum);
+                    this.numChildNum.Value = iChildNum;
                 }
 
                 // As described at const declaration, we override hard-coding name of "Any Child" only

@@ -89,6 +89,7 @@ namespace Dorvevia.QTP.XmlEditor
             // When the tag data wraps a known element, its owning document replaces the current
             // one; otherwise the document set by an earlier load or through XmlDoc is kept.
             MicXmlIfs.IXMLElemIfs2 rootXmlIfs = tagData.XMLElemIfs as MicXmlIfs.IXMLElemIfs2;
+            MicXmlIfs.IXMLIfs3 oPrevDoc = m_oXmlDoc;
             if (rootXmlIfs != null)
             {
                 m_oXmlDoc = rootXmlIfs.Document as MicXmlIfs.IXMLIfs3;
@@ -108,7 +109,10 @@ namespace Dorvevia.QTP.XmlEditor
                     strError = StringTable.Get(strRes, "UNKNOWN_ERROR");
                 }
                 string strErrorMsg = String.Format(StringTable.Get(strRes, "LOAD_XML_ERROR"), strError);
-                System.Windows.Forms.MessageBox.Show(strErrorMsg, "QuickTest Professional", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning);
+                // The text and file loads have warned already about the document they fill the
+                // tree with through here.
+                if (m_oXmlDoc != oPrevDoc)
+                    System.Windows.Forms.MessageBox.Show(strErrorMsg, "QuickTest Professional", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning);
             }
             else if (strError != "") 
             {
@@ -128,15 +132,15 @@ namespace Dorvevia.QTP.XmlEditor
         public void LoadXml(string sXml) 
         {
             // Each text load creates a new document, so nothing from the previous document
-            // survives.
-            m_oXmlDoc = (MicXmlIfs.IXMLIfs3)Microsoft.VisualBasic.Interaction.CreateObject("Dorvevia.XmlDataIfsImpl");
+            // survives a successful load; a failed one keeps the previous document.
+            MicXmlIfs.IXMLIfs3 oXmlDoc = (MicXmlIfs.IXMLIfs3)Microsoft.VisualBasic.Interaction.CreateObject("Dorvevia.XmlDataIfsImpl");
             try
             {
                 // A null or empty string leaves the new document unloaded instead of calling Load
                 // with no content.
                 if (sXml != null && sXml.Length > 0)
                 {
-                    m_oXmlDoc.Load(sXml);
+                    oXmlDoc.Load(sXml);
                 }
             }
             catch (XmlException exp)
@@ -160,8 +164,8 @@ namespace Dorvevia.QTP.XmlEditor
             }
 
             int iLine = 0, iColumn = 0;
-            string strError = m_oXmlDoc.GetLastError(ref iLine, ref iColumn);
-            m_oTree.ReadOnly = m_oXmlDoc.IsReadOnly();
+            string strError = oXmlDoc.GetLastError(ref iLine, ref iColumn);
+            m_oTree.ReadOnly = oXmlDoc.IsReadOnly();
             if (m_oTree.ReadOnly)
             {
                 // QCCR65925 - Handle XML with multiple root elements
@@ -179,23 +183,25 @@ namespace Dorvevia.QTP.XmlEditor
 
             // Tag data is always rebuilt from the whole document after a successful load; a null
             // result is treated as a failed load.
-            m_oTagData = m_oTagHelper.BuildTagDataTree(m_oXmlDoc) as XMLExData.IXMLTagData;
+            m_oTagData = m_oTagHelper.BuildTagDataTree(oXmlDoc) as XMLExData.IXMLTagData;
             if (m_oTagData == null) 
             {
                 throw new ArgumentException();
             }
+            m_oXmlDoc = oXmlDoc;
             // The tag-data overload runs the error checks a second time and fills the tree.
             LoadXml(m_oTagData);
         }
 
         public void LoadXmlFile(string sFileName)
         {
-            // As with text loading, a file load always starts from a new document.
-            m_oXmlDoc = (MicXmlIfs.IXMLIfs3)Microsoft.VisualBasic.Interaction.CreateObject("Dorvevia.XmlDataIfsImpl");
+            // As with text loading, a file load always starts from a new document, which replaces
+            // the previous one only once it is loaded and checked.
+            MicXmlIfs.IXMLIfs3 oXmlDoc = (MicXmlIfs.IXMLIfs3)Microsoft.VisualBasic.Interaction.CreateObject("Dorvevia.XmlDataIfsImpl");
 
             try
             {
-                m_oXmlDoc.LoadFile(sFileName);
+                oXmlDoc.LoadFile(sFileName);
             }
             catch (XmlException exp)
             {
@@ -210,8 +216,8 @@ namespace Dorvevia.QTP.XmlEditor
             }            
 
             int iLine = 0, iColumn = 0;
-            string strError = m_oXmlDoc.GetLastError(ref iLine, ref iColumn);
-            m_oTree.ReadOnly = m_oXmlDoc.IsReadOnly();
+            string strError = oXmlDoc.GetLastError(ref iLine, ref iColumn);
+            m_oTree.ReadOnly = oXmlDoc.IsReadOnly();
             if (m_oTree.ReadOnly) {
 
                 // QCCR65925 - Handle XML with multiple root elements
@@ -224,17 +230,22 @@ namespace Dorvevia.QTP.XmlEditor
             }
             else if (strError != "") 
             {
+                // As with a parse failure, the user is told before the load fails, since the root
+                // import drops the exception.
+                System.Windows.Forms.MessageBox.Show(String.Format(StringTable.Get(strRes, "LOAD_XML_FAIL"), strError), "QuickTest Professional", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error);
                 throw new ArgumentException();
             }
         
 
             // A null tag tree from the helper means the file could not be mapped and aborts the
             // load.
-            m_oTagData = m_oTagHelper.BuildTagDataTree(m_oXmlDoc) as XMLExData.IXMLTagData;
+            m_oTagData = m_oTagHelper.BuildTagDataTree(oXmlDoc) as XMLExData.IXMLTagData;
             if (m_oTagData == null) 
             {
+                System.Windows.Forms.MessageBox.Show(StringTable.Get(strRes, "LOAD_XML_FAIL_UNKNOWN"), "QuickTest Professional", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error);
                 throw new ArgumentException();
             }
+            m_oXmlDoc = oXmlDoc;
             LoadXml(m_oTagData);
         }
 
@@ -312,12 +323,12 @@ namespace Dorvevia.QTP.XmlEditor
                 return;
             }
 
-            // A single selected item without a parent is the root; the delete is cancelled
-            // silently.
-            if (EventData.Count == 1)
+            // An item without a parent is the root; a selection holding it is not deleted, and the
+            // delete is cancelled silently before anything is removed.
+            for (int iLoop = 0; iLoop < EventData.Count; ++iLoop)
             {
                 // The root element cannot be deleted
-                XMLExData.IXMLTagData tagData = (XMLExData.IXMLTagData)EventData.AllItems[0];
+                XMLExData.IXMLTagData tagData = (XMLExData.IXMLTagData)EventData.AllItems[iLoop];
                 if (((XMLExData.IXMLTagData)tagData.GetParent()) == null)
                 {
                     EventData.Cancel = true;
@@ -335,8 +346,8 @@ namespace Dorvevia.QTP.XmlEditor
 				return;
 			}
 
-	        // A parentless item in a multi-selection is not filtered out above; it throws here,
-	        // after earlier items may already be removed.
+	        // Parentless items were refused above, so the throw below is not reached from a
+	        // selection.
 	        for (int iLoop = 0; iLoop < EventData.Count; ++iLoop)
             {
                 XMLExData.IXMLTagData tagData = (XMLExData.IXMLTagData)EventData.AllItems[iLoop];
@@ -357,7 +368,7 @@ namespace Dorvevia.QTP.XmlEditor
                 else
                 {
                     xmlData.SetValue("");
-                    xmlData.Clear((int)MicXmlIfs.CleanOptionsFlags.CLEAN_CHILDELEMENTS);
+                    xmlData.Clear((int)XMLEditorIfsLib.ePositioning.POS_VAL);
                     parent.PutTagValue(null);
                 }
             }

@@ -28,7 +28,9 @@ namespace Dorvevia.QTP.XmlEditor
             // was a root, the parent stays null and selection is left alone.
             UltraTreeNode oParentNode = null;
 
-            foreach (UltraTreeNode node in XmlTreeView.SelectedNodes)			
+            // The loop runs over a copy of the selection, since removing a node takes it out of
+            // the selection.
+            foreach (UltraTreeNode node in XmlTreeView.SelectedNodes.All)			
             {
                 oParentNode = node.Parent;
                 node.Remove();

@@ -186,7 +186,7 @@ namespace Dorvevia.QTP.XmlEditor
 			if(!XmlTreeView.IsExpandAll)
 			{
 				// The cursor is restored in XmlTreeView_AfterExpand only when it is still the wait
-				// cursor and a saved cursor exists.
+				// cursor and a saved cursor exists, or below when the expand is cancelled.
 				currentCursor = this.ParentForm.Cursor;
 				this.ParentForm.Cursor = Cursors.WaitCursor;
 			}
@@ -205,6 +205,9 @@ namespace Dorvevia.QTP.XmlEditor
 					// can happen if user executed the 'undo' epxand action
 					// user has no way to previously add an undetached child node
 					e.Cancel = true;
+					// AfterExpand does not run for a cancelled expand, so the cursor is put back here.
+					if(!XmlTreeView.IsExpandAll)
+						this.ParentForm.Cursor = currentCursor;
 					return;
 				}
 				XMLDataIfsLib.IXMLElemCollIfs pCollIfs = pElemIfs.ChildElements();
@@ -339,22 +342,14 @@ namespace Dorvevia.QTP.XmlEditor
 			if(node == null)
 				return;
 
-			// The copy goes under the first selected node. m_bCut is still set at this point, so
-			// PasteNodeRecursive passes the cut state in the event data. The target's own children
-			// are built first, since the paste marks it as expanded.
+			// The copy goes under the first selected node. m_bCut is cleared before
+			// PasteNodeRecursive passes it in the event data, so a cut is pasted as a copy and its
+			// original is removed below only once the whole copy is in place and kept. The
+			// target's own children are built first, since the paste marks it as expanded.
 			node.Expanded = true;
+			bool bCut = m_bCut;
+			m_bCut = false;
 			UltraTreeNode newNode = PasteNodeRecursive(node, m_NodesToCopy[0]);
-
-			// cut requires removing the original node:
-			if (m_bCut == true)
-			{
-				// The flag is cleared before removing the node, so only the first paste after a
-				// cut moves the node. Later pastes copy it.
-				m_bCut = false;
-				UltraTreeNode cutNode = m_NodesToCopy[0].Parent;
-				if (cutNode != null)
-					cutNode.Nodes.Remove(m_NodesToCopy[0]);
-			}
 
 			if (newNode == null)
 				return;
@@ -382,19 +377,28 @@ namespace Dorvevia.QTP.XmlEditor
 					MessageBoxButtons.YesNo, MessageBoxIcon.Warning);
 				if (result != DialogResult.Yes)
 				{
-					// If the user does not answer Yes, the pasted node is removed again. Either
-					// way the method returns without marking the control dirty.
+					// If the user does not answer Yes, the pasted node is removed again (a cut
+					// keeps its original) and the method returns without marking the control dirty.
 					this.RemoveNode(newNode);
+					return;
 				}
-					
-				return;
+			}
+
+			// cut requires removing the original node:
+			if (bCut == true)
+			{
+				// The flag was cleared above, so only the first paste after a cut moves the node.
+				// Later pastes copy it. The node goes from the document, the tag data and the tree.
+				UltraTreeNode cutNode = m_NodesToCopy[0].Parent;
+				if (cutNode != null)
+					this.RemoveNode(m_NodesToCopy[0]);
 			}
 
 			SetDirty(true);
 			if (i_UpdateMenus != null)
 			{
 				EditorNodesEventArgs EventData = null;
-				if (XmlTreeView.Nodes.Count > 0)
+				if (XmlTreeView.SelectedNodes.Count > 0)
 				{
 					UltraTreeNode selectedNode = XmlTreeView.SelectedNodes[0];
 					if(selectedNode.Tag != null && selectedNode.Tag is XMLExtendedDataIfsLib.IXMLTagData)
@@ -780,9 +784,11 @@ namespace Dorvevia.QTP.XmlEditor
 			{
 				try
 				{
-					// If a child fails to paste, null is returned from this level only. The
-					// children already added stay in the tree.
-					PasteNodeRecursive(newNode, treeNodeToCopy.Nodes[i]);
+					// If a child fails to paste, null is returned from this level and every level
+					// above it, so a cut keeps its original. The children already added stay in
+					// the tree.
+					if (PasteNodeRecursive(newNode, treeNodeToCopy.Nodes[i]) == null)
+						return null;
 				}
 				catch(Exception)
 				{

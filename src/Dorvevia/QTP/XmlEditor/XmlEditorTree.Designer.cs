@@ -156,7 +156,7 @@ namespace Dorvevia.QTP.XmlEditor
 			// 
 			// miDuplicate
 			// 
-			this.miDuplicate.Enabled = ((bool)(resources.GetObject("miPaste.Enabled")));
+			this.miDuplicate.Enabled = ((bool)(resources.GetObject("miDuplicate.Enabled")));
 			this.miDuplicate.Index = 3;
 			this.miDuplicate.Shortcut = ((System.Windows.Forms.Shortcut)(resources.GetObject("miDuplicate.Shortcut")));
 			this.miDuplicate.ShowShortcut = ((bool)(resources.GetObject("miDuplicate.ShowShortcut")));

@@ -339,12 +339,12 @@ namespace Dorvevia.QTP.XmlEditor
 			if (null != i_UpdateMenus)
 			{
                 EditorNodesEventArgs eventargs = null;
-                if (this.XmlTreeView.Nodes.Count > 0)
+                if (this.XmlTreeView.SelectedNodes.Count > 0)
                 {
 
-                    // The first selected node is read whenever the tree is not empty. Its tag is
-                    // passed on only when it is an IXMLTagData; otherwise the handler receives
-                    // null.
+                    // The first selected node is read whenever a node is selected. Its tag is
+                    // passed on only when it is an IXMLTagData; otherwise (and with nothing
+                    // selected) the handler receives null.
                     UltraTreeNode tn = this.XmlTreeView.SelectedNodes[0];
                     if (tn.Tag != null && tn.Tag is XMLExtendedDataIfsLib.IXMLTagData)
                     {
