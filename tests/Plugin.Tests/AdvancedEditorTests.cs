@@ -173,10 +173,12 @@ namespace Plugin.Tests
             Assert.Equal(new[] { "The attribute was not set as an output value." }, messages);
         }
 
-        [Fact]
-        public void ValueCellButtonParameterizesTheAttribute()
+        [Theory]
+        [InlineData(false)]
+        [InlineData(true)]
+        public void ValueCellButtonParameterizesTheAttribute(bool output)
         {
-            var e = Open(false);
+            var e = Open(output);
             UltraTreeNode item = Select(e, 0);
             DataGridView grid = Grid(e);
             grid.CurrentCell = grid.Rows[0].Cells["Value"];
@@ -184,19 +186,8 @@ namespace Plugin.Tests
             object attr = null;
             ((IXMLTagData)item.Tag).GetAttrByName("id", ref attr);
             Assert.Equal("attribute_id", ((IXMLAttrData)attr).ParamCommand);
-        }
-
-        [Fact]
-        public void OutputValueCellButtonParameterizesTheAttributeAndChecksItsNode()
-        {
-            var e = Open(true);
-            UltraTreeNode item = Select(e, 0);
-            DataGridView grid = Grid(e);
-            grid.CurrentCell = grid.Rows[0].Cells["Value"];
-            Answer(true, () => Click(grid.Controls.OfType<Button>().Single(b => b.Visible)));
-            object attr = null;
-            ((IXMLTagData)item.Tag).GetAttrByName("id", ref attr);
-            Assert.Equal(new object[] { "attribute_id", CheckState.Checked }, new object[] { ((IXMLAttrData)attr).ParamCommand, item.CheckedState });
+            // In output mode the node is checked once the dialog has run.
+            Assert.Equal(output ? CheckState.Checked : CheckState.Unchecked, item.CheckedState);
             Assert.Empty(messages);
         }
 
