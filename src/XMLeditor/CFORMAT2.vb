@@ -201,7 +201,7 @@ Namespace XMLeditor
         ' 文字情報を設定する
         Private Sub SetCharFormat(ByRef cf As CHARFORMAT2)
             ' wParam 0 is SCF_DEFAULT, so this sets the default format, not the selection.
-            SendMessage(Me.RichTextHandle, EM_SETCHARFORMAT, 0, cf)
+            SendMessage(Me.RichTextHandle, EM_SETCHARFORMAT, SCF_DEFAULT, cf)
         End Sub
 
     End Class

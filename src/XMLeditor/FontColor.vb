@@ -93,7 +93,6 @@ Public Class FontColor
                 cometb3.Value = iro(3, 2)
                 Panel4.BackColor = Color.FromArgb(iro(3, 0), iro(3, 1), iro(3, 2))
         End Select
-        Dim ua As Integer
     End Sub
 
     Private Sub FontColor_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
