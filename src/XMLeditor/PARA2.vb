@@ -73,19 +73,19 @@ Friend Structure PARAFORMAT2
     Private p2 As PARAFORMAT2
 
     ' Numbering options
-    Private ConstPFN_BULLET As Short = 1
-    Private ConstPFN_ARABIC As Short = 2
-    Private ConstPFN_LCLETTER As Short = 3
-    Private ConstPFN_UCLETTER As Short = 4
-    Private ConstPFN_LCROMAN As Short = 5
-    Private ConstPFN_UCROMAN As Short = 6
+    Private Const PFN_BULLET As Short = 1
+    Private Const PFN_ARABIC As Short = 2
+    Private Const PFN_LCLETTER As Short = 3
+    Private Const PFN_UCLETTER As Short = 4
+    Private Const PFN_LCROMAN As Short = 5
+    Private Const PFN_UCROMAN As Short = 6
 
     ' Numbering style options
-    Private ConstPFNS_PAREN As Short = &H0S
-    Private ConstPFNS_PARENS As Short = &H100S
-    Private ConstPFNS_PERIOD As Short = &H200S
-    Private ConstPFNS_PLAIN As Short = &H300S
-    Private ConstPFNS_NONUMBER As Short = &H400S
+    Private Const PFNS_PAREN As Short = &H0S
+    Private Const PFNS_PARENS As Short = &H100S
+    Private Const PFNS_PERIOD As Short = &H200S
+    Private Const PFNS_PLAIN As Short = &H300S
+    Private Const PFNS_NONUMBER As Short = &H400S
 
     ''' <summary>
     ''' Must be set through SetRichTextHandle before any setter runs.
