@@ -379,8 +379,7 @@ namespace XMLEditor
 
             string match = tbSearch.Text;
 
-            XmlNode current = _xnCurrent;
-            List<XmlNode> results = searchNodes(current, match);
+            List<XmlNode> results = searchNodes(_xnCurrent, match);
             // A single hit navigates at once. Any other count, including none, opens the selection
             // window, and the timer picks up the choice from it.
             if (results.Count == 1)
