@@ -177,7 +177,7 @@ namespace Dorvevia.QTP.XmlEditor
 			// DataKey holds bit flags. Bit 1 means SetTreeNodeData has already run, and bit 2
 			// means the children were built here. Without this check, a second expand would add
 			// every child again.
-			if(e.TreeNode.DataKey != null && ((int)e.TreeNode.DataKey & 2) != 0)
+			if(e.TreeNode.DataKey != null && ((int)e.TreeNode.DataKey & EXPANDED) != 0)
 				return; //node was already expanded
 
 			SetTreeNodeData(e.TreeNode);
@@ -234,9 +234,9 @@ namespace Dorvevia.QTP.XmlEditor
 				m_bIsDirty = bIsDirtySaved; // restore this from before dummy building
 				//mark the node as expanded by marking its DataKey
 				if(e.TreeNode.DataKey == null)
-					e.TreeNode.DataKey = (int) 2;
+					e.TreeNode.DataKey = EXPANDED;
 				else
-					e.TreeNode.DataKey = (int) e.TreeNode.DataKey | 2;
+					e.TreeNode.DataKey = (int) e.TreeNode.DataKey | EXPANDED;
 
 				//after building the tree, select the first node (otherwise the root is selected)
 				if (!XmlTreeView.IsExpandAll && XmlTreeView.SelectedNodes.Count != 0)
@@ -567,13 +567,13 @@ namespace Dorvevia.QTP.XmlEditor
 					
 			// Bit 1 guards against running this more than once. Adding the value child would
 			// otherwise make the parent rebuild itself.
-			if(node.DataKey != null && ((int)node.DataKey & 1) > 0)
+			if(node.DataKey != null && ((int)node.DataKey & DATA_WAS_LOADED) > 0)
 				return;
 
 			if(node.DataKey == null)
-				node.DataKey = (int) 1;
+				node.DataKey = DATA_WAS_LOADED;
 			else
-				node.DataKey = (int) node.DataKey | 1;
+				node.DataKey = (int) node.DataKey | DATA_WAS_LOADED;
 
 			XMLExtendedDataIfsLib.IXMLTagData pTagData = node.Tag as XMLExtendedDataIfsLib.IXMLTagData;
 			if(pTagData == null)
@@ -802,10 +802,10 @@ namespace Dorvevia.QTP.XmlEditor
 				// Bit 2 is set on both the parent and the new node, so BeforeExpand treats them as
 				// already built. Otherwise it would add the children a second time on top of the
 				// pasted copies.
-				nParentData = (int)treeNodeToCopy.Parent.DataKey | 2;
+				nParentData = (int)treeNodeToCopy.Parent.DataKey | EXPANDED;
 			}
 			newNode.Parent.DataKey = nParentData;
-			newNode.DataKey = (int)treeNodeToCopy.DataKey | 2;
+			newNode.DataKey = (int)treeNodeToCopy.DataKey | EXPANDED;
 			newNode.CheckedState = treeNodeToCopy.CheckedState;
 			newNode.Expanded = treeNodeToCopy.Expanded;
 			newNode.Override.NodeAppearance = treeNodeToCopy.Override.NodeAppearance;
