@@ -459,7 +459,7 @@ namespace Dorvevia.QTP.XmlEditor
             // EnableMenus.
             if (m_oTree.ReadOnly) 
             {
-                menuFlag = 128;
+                menuFlag = (long)eMenuItems.mEditAsTex;
             } 
             else if (oSelectItemsList == null) 
             {
@@ -482,7 +482,7 @@ namespace Dorvevia.QTP.XmlEditor
                     } 
                     else 
                     {
-                        menuFlag = 32;
+                        menuFlag = (long)eMenuItems.mExport;
                     }
 
                     object vartmp = null;
@@ -491,7 +491,7 @@ namespace Dorvevia.QTP.XmlEditor
                     // Bit 8 is added only for an element without a value.
                     if (vartmp == null) 
                     {
-                        menuFlag |= 8;
+                        menuFlag |= (long)eMenuItems.mAddValue;
                     }
 
                     // Bits 1, 64 and 128 are always added for a single element.
@@ -505,11 +505,11 @@ namespace Dorvevia.QTP.XmlEditor
                         // clipboard holds no value to copy.
                         if (data == null) 
                         {
-                            menuFlag |= 512;
+                            menuFlag |= (long)eMenuItems.mPaste;
                         } 
                         else if (!m_oTree.HasValueToCopy) 
                         {
-                            menuFlag |= 512;
+                            menuFlag |= (long)eMenuItems.mPaste;
                         }
                     }
                 }

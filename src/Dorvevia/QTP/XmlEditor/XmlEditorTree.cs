@@ -364,7 +364,7 @@ namespace Dorvevia.QTP.XmlEditor
             }
             if (ReadOnly && this.XmlTreeView.Nodes.Count > 0)
             {
-                this.EnableMenus(32);
+                this.EnableMenus((long)eMenuItems.mExport);
             }
 		}
 
