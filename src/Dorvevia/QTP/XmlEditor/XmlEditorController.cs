@@ -561,12 +561,12 @@ namespace Dorvevia.QTP.XmlEditor
             {
                 // Bit 0x8 marks the attribute as checked; element-level attribute checking is
                 // switched off only when no attribute in the grid is checked.
-                attributeTag.Flags = attributeTag.Flags | 0x8;
+                attributeTag.Flags = attributeTag.Flags | XmlEditorTree.AttrFlagCheck;
                 newItemData.SetCheckAttrs(1);
             } 
             else 
             {
-                attributeTag.Flags = attributeTag.Flags & ~0x8;
+                attributeTag.Flags = attributeTag.Flags & ~XmlEditorTree.AttrFlagCheck;
                 if ( !m_oTree.AreAttributesChecked() )
                 {
                     newItemData.SetCheckAttrs(0);
@@ -629,13 +629,13 @@ namespace Dorvevia.QTP.XmlEditor
                 // attributes are flagged.
                 if (m_oTree.FlagUnparamAttribs()) 
                 {
-                    attrTag.Flags = attrTag.Flags | 0x8;
+                    attrTag.Flags = attrTag.Flags | XmlEditorTree.AttrFlagCheck;
                 }
                 itemData.SetCheckAttrs(1);
             } 
             else 
             {
-                attrTag.Flags = attrTag.Flags & ~0x8;
+                attrTag.Flags = attrTag.Flags & ~XmlEditorTree.AttrFlagCheck;
                 if ( !m_oTree.AreAttributesChecked() )
                 {
                     itemData.SetCheckAttrs(0);

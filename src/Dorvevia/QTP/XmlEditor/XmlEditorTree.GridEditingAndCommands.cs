@@ -574,7 +574,7 @@ namespace Dorvevia.QTP.XmlEditor
 				// Bit 1 of the dialog's compare flags maps to bit 4 of the attribute flags, the
 				// reverse of the mapping into uiExpFlag above. The two must stay in step or the
 				// option flips on each round trip.
-				if ((param.CompareFlags & 1) == 1)
+				if ((param.CompareFlags & CT_RegExp) == CT_RegExp)
 				{
 					attr.Flags |= 4;
 				}
@@ -661,7 +661,7 @@ namespace Dorvevia.QTP.XmlEditor
 			if (bError)
 			{
 				SetDirty(true);
-				if ((param.CompareFlags & 1) == 1)
+				if ((param.CompareFlags & CT_RegExp) == CT_RegExp)
 				{
 					tag.Flags |= 4;
 				}
@@ -808,7 +808,7 @@ namespace Dorvevia.QTP.XmlEditor
 		/// </summary>
 		internal virtual int GetFlag()
 		{
-			return 2;
+			return (int)eXMLFlagsCode.eFlagParam;
 		}
 		protected virtual tagParamUsage GetUsage()
 		{
