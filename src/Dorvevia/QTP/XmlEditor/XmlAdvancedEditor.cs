@@ -301,7 +301,7 @@ namespace Dorvevia.QTP.XmlEditor
             if (this.m_bIsOutput == true)
             {
                 // Use can edit only the check field
-                if ((string)e.Cell.Column.Key == "Check")
+                if (e.Cell.Column.Key == "Check")
                     return;
 
                 // Use can edit everything in Add Row

@@ -508,7 +508,7 @@ namespace Dorvevia.QTP.XmlEditor
 		{			
 			// four options for a node:
 			// 1 check node
-			tagData.Check = (bChecked ? (short)1 : (short)0);
+			tagData.Check = (bChecked ? 1 : 0);
 
 			int nNumOfAttrs = tagData.NumOfAttrs;
 			for(int i=0; i<nNumOfAttrs; ++i)
@@ -538,7 +538,7 @@ namespace Dorvevia.QTP.XmlEditor
 			// The value node is checked or cleared together with its element. Both text values and
 			// parameter values go through this line.
 			if(pVal!=null && pVal is XMLExtendedDataIfsLib.IXMLTagData)
-				(pVal as XMLExtendedDataIfsLib.IXMLTagData).Check = (bChecked ? (short)1 : (short)0);
+				(pVal as XMLExtendedDataIfsLib.IXMLTagData).Check = (bChecked ? 1 : 0);
 
 			// 4 uncheck its children nodes 
 			int nNumOfChilds = tagData.NumOfChilds;

@@ -389,9 +389,7 @@ namespace Dorvevia.QTP.XmlEditor
             }
             UltraTreeNode Node = XmlTreeView.Nodes[0];
             if (Node != null && Node.Tag != null) {
-                XMLExtendedDataIfsLib.IXMLTagData tagData =
-                    (XMLExtendedDataIfsLib.IXMLTagData)Node.Tag;
-                return tagData;
+                return (XMLExtendedDataIfsLib.IXMLTagData)Node.Tag;
             }
             return null;
         }
@@ -736,8 +734,7 @@ namespace Dorvevia.QTP.XmlEditor
             XmlTreeView.BeginUpdate();
 
             XmlTreeView.Nodes.Clear();
-            XMLExtendedDataIfsLib.IXMLTagData tag = tagData;
-            XMLDataIfsLib.IXMLElemIfs xmlElem = (XMLDataIfsLib.IXMLElemIfs)tag.XMLElemIfs;
+            XMLDataIfsLib.IXMLElemIfs xmlElem = (XMLDataIfsLib.IXMLElemIfs)tagData.XMLElemIfs;
             BuildTree(xmlElem, tagData, null, -1);
 
             XmlTreeView.EndUpdate();
@@ -870,8 +867,6 @@ namespace Dorvevia.QTP.XmlEditor
 
             if (!XmlTreeView.IsExpandAll)
             {
-                XMLExtendedDataIfsLib.IXMLTagData tag = tagData;
-
                 // Unlike BuildTree, the indicator is always shown here, whether or not children
                 // exist.
                 currentNode.Override.ShowExpansionIndicator = ShowExpansionIndicator.CheckOnExpand;
@@ -881,7 +876,7 @@ namespace Dorvevia.QTP.XmlEditor
                 try
                 {
                 if(ShowCheckBoxes)
-                    currentNode.CheckedState = (tag.Check == 1) ? CheckState.Checked : CheckState.Unchecked;
+                    currentNode.CheckedState = (tagData.Check == 1) ? CheckState.Checked : CheckState.Unchecked;
                 }
                 finally
                 {
