@@ -389,8 +389,8 @@ namespace Dorvevia.QTP.XmlEditor
 			{
 				// The flag was cleared above, so only the first paste after a cut moves the node.
 				// Later pastes copy it. The node goes from the document, the tag data and the tree.
-				UltraTreeNode cutNode = m_NodesToCopy[0].Parent;
-				if (cutNode != null)
+				UltraTreeNode cutParent = m_NodesToCopy[0].Parent;
+				if (cutParent != null)
 					this.RemoveNode(m_NodesToCopy[0]);
 			}
 

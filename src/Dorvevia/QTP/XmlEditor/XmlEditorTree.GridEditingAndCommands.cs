@@ -559,16 +559,16 @@ namespace Dorvevia.QTP.XmlEditor
 			param.SetRack(m_Rack);
 			param.Usage = GetUsage();
 
-			bool bError = false;
+			bool bChanged = false;
 
 			paramLauncher.ShowParamDialog(
 				param,
 				new XmlEditorCellValidator(),
-				ref bError);
+				ref bChanged);
 
 			// The code treats a true result from the dialog as a confirmed change. Flags, value
 			// and grid are only touched in that case.
-			if (bError)
+			if (bChanged)
 			{
 				SetDirty(true);
 				// Bit 1 of the dialog's compare flags maps to bit 4 of the attribute flags, the
@@ -607,7 +607,7 @@ namespace Dorvevia.QTP.XmlEditor
 				UpdateAppearance(XmlTreeView.SelectedNodes[0], tag);
 				UpdateAttributeGrid(Controller.GetAttributesList(tag));
 			}
-			return bError;
+			return bChanged;
 		}
 
 		public virtual bool ParameterizeValue(UltraGridCell Cell, IQTParamCtl paramLauncher)
@@ -651,14 +651,14 @@ namespace Dorvevia.QTP.XmlEditor
 			param.SetRack(m_Rack);
 			param.Usage = GetUsage();
 
-			bool bError = false;
+			bool bChanged = false;
 
 			paramLauncher.ShowParamDialog(
 				param,
 				new XmlEditorCellValidator(),
-				ref bError);
+				ref bChanged);
 
-			if (bError)
+			if (bChanged)
 			{
 				SetDirty(true);
 				if ((param.CompareFlags & CT_RegExp) == CT_RegExp)
@@ -687,7 +687,7 @@ namespace Dorvevia.QTP.XmlEditor
 				ClearAttributesGrid();
 				UpdateAttributeGrid(tag);
 			}
-			return bError;
+			return bChanged;
 		}
 
 		#endregion
